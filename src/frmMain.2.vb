@@ -9,7 +9,7 @@ Partial Public Class frmMain
     ''' <summary>
     ''' Only mode 3 leaves BtnAutobet visible when the form loads.
     ''' </summary>
-    Dim RunMode As Integer = 1  '1:シミュレーション、3-実馬予想
+    Public RunMode As Integer = 1  '1:シミュレーション、3-実馬予想
 
     Dim strBameibuff(2000) As String
 

@@ -723,6 +723,15 @@ Partial Public Class frmMain
         btnGetRace.Enabled = True
     End Sub
 
+    ''' <summary>
+    ''' AutobetForm reads the race count from labelRacecount when it is created, so the count of
+    ''' listed races is set there first; then the form is shown modally and runs the day.
+    ''' </summary>
+    Private Sub BtnAutobet_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnAutobet.Click
+        labelRacecount.Text = lstRace.Items.Count
+        AutobetForm.ShowDialog()
+    End Sub
+
     '=========================================
     '　デザイナフィールド
     '=========================================

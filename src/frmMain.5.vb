@@ -411,6 +411,61 @@ Partial Public Class frmMain
 
 	End Sub
 	''' <summary>
+	''' 走破タイム取得: reads the day's SE records and, for the runners of the matching venue and race,
+	''' stores the finish time in seconds and the speed over kyori metres by horse number. A runner
+	''' with no time keeps 0 in both.
+	''' </summary>
+	Public Sub SouhaTimeget(ByRef strRaceday As String, ByRef strJyo As String, ByRef strRace As String, ByRef Timebuff() As Single, ByRef Speedbuff() As Single, ByRef kyori As Integer)
+		
+		Dim JV_SE_RACE_UMA As JVLink_Stluct.JV_SE_RACE_UMA
+		Dim retcode As Long
+		Dim umaban As Integer
+		
+		Dim DataSpec As String = "0B15" '変更を監視したいデータ種別を設定する
+		
+		retcode = AxJVLink1.JVRTOpen(DataSpec, strRaceday) 'リアルタイム形式でデータを取得する
+		
+		'データがなくなるまで繰り返す。
+		Do
+			System.Windows.Forms.Application.DoEvents()
+
+			'データが設定されるバッファと保存ファイル名領域を初期化(必ず初期化すること)
+			strBuff = New String(Chr(0), 110000)
+
+			strFileName = New String(Chr(0), lNameSize)
+			
+			'JVReadを実施
+			retcode = AxJVLink1.JVRead(strBuff, (110000), strFileName)
+			
+			Select Case retcode
+				Case 0
+					Exit Do
+				Case -1, -3
+					' ファイルの切換、ダウンロード中は処理を継続
+				Case -201, -203, -503
+					Exit Do
+				Case Is > 0
+					If Mid(strBuff, 1, 2) = "SE" Then
+						Call JV_SE_RACE_UMA.SetData(strBuff)
+						
+						If CDbl(strJyo) = Val(JV_SE_RACE_UMA.id.JyoCD) And CDbl(strRace) = Val(JV_SE_RACE_UMA.id.RaceNum) Then
+							umaban = Val(JV_SE_RACE_UMA.Umaban)
+							' The time is mSSs: 1345 is 1 minute 34.5 seconds, 94.5 s.
+							Timebuff(umaban) = Val(Mid(JV_SE_RACE_UMA.Time, 1, 1)) * 60 + Val(Mid(JV_SE_RACE_UMA.Time, 2, 3)) / 10
+							If Timebuff(umaban) > 0 Then Speedbuff(umaban) = kyori / Timebuff(umaban)
+						End If
+					End If
+			End Select
+		Loop
+		
+		'JVLinkの停止
+		retcode = AxJVLink1.JVClose()
+		If retcode <> 0 Then
+			MsgBox("JVCloseエラー：" & retcode)
+		End If
+
+	End Sub
+	''' <summary>
 	''' pi, pdf and cdf must be set before the call, with pdf and cdf holding at least 4001
 	''' elements. Hnum must stay at 28 or below to fit pdftheta and thetadash.
 	''' </summary>
