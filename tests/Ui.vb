@@ -12,7 +12,7 @@ Friend Class Ui
     ''' <summary>The texts of the message boxes shown, in order.</summary>
     Public ReadOnly Messages As New List(Of String)
     Private ReadOnly answers As New List(Of KeyValuePair(Of Func(Of Form, Boolean), Action(Of Form)))
-    Private ReadOnly answered As New HashSet(Of Form)
+    Private ReadOnly answeredBoxes As New HashSet(Of Form)
 
     Public Shared ReadOnly Property Forms As Global.複将軍.My.MyProject.MyForms
         Get
@@ -42,12 +42,12 @@ Friend Class Ui
             End Sub)
         thread.SetApartmentState(ApartmentState.STA)
         thread.Start()
-        If Not thread.Join(TimeSpan.FromMinutes(3)) Then Throw New TimeoutException("the test's window thread did not end")
+        If Not thread.Join(TimeSpan.FromMinutes(1)) Then Throw New TimeoutException("the test's window thread did not end")
         If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
         Return ui
     End Function
 
-    ''' <summary>The first window that matches gets act, once.</summary>
+    ''' <summary>The first window that matches, when it matches, gets act, once.</summary>
     Public Sub Answer(ByVal match As Func(Of Form, Boolean), ByVal act As Action(Of Form))
         answers.Add(New KeyValuePair(Of Func(Of Form, Boolean), Action(Of Form))(match, act))
     End Sub
@@ -73,17 +73,17 @@ Friend Class Ui
 
     Private Sub Answer(ByVal sender As Object, ByVal e As EventArgs)
         For Each form As Form In Application.OpenForms.Cast(Of Form)().ToArray()
-            If answered.Contains(form) OrElse Not form.Visible Then Continue For
+            If Not form.Visible Then Continue For
             Dim text As FieldInfo = form.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
             If text IsNot Nothing Then
-                answered.Add(form)
-                Messages.Add(CStr(text.GetValue(form)))
-                form.BeginInvoke(New MethodInvoker(AddressOf form.Close))
+                If answeredBoxes.Add(form) Then
+                    Messages.Add(CStr(text.GetValue(form)))
+                    form.BeginInvoke(New MethodInvoker(AddressOf form.Close))
+                End If
                 Continue For
             End If
             For Each pair In answers
                 If pair.Key(form) Then
-                    answered.Add(form)
                     answers.Remove(pair)
                     Dim target As Form = form
                     form.BeginInvoke(New MethodInvoker(Sub() pair.Value.Invoke(target)))

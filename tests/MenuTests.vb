@@ -1,0 +1,73 @@
+Imports System.Drawing.Printing
+
+''' <summary>Jobs 4, 7, 8 and 9: printing, the JV-Link settings, the exit dialog and the about box.</summary>
+Public Class MenuTests
+    <Fact>
+    Public Sub PrintDrawsTheSheetOfTheViewedRace()
+        Dim day As New RaceDay()
+        day.AddRace("05", 11, "1540", 1600, RaceTests.Twelve, {3, 1, 5})
+        Dim preview As New PreviewPrintController()
+        Dim run = Ui.Run(Sub(u)
+                             Dim main = RaceTests.Open(0)
+                             main.PrintDocument1.PrintController = preview
+                             u.Click("Print", "OK")
+                             main.btnPrint.PerformClick()
+                         End Sub)
+        Assert.Empty(run.Messages)
+        Dim pages = preview.GetPreviewPageInfo()
+        Assert.Single(pages)
+        Assert.True(pages(0).PhysicalSize.Width > 0)
+    End Sub
+
+    <Fact>
+    Public Sub PrintWithoutARaceViewedSaysSo()
+        Dim day As New RaceDay()
+        day.AddRace("05", 11, "1540", 1600, RaceTests.Twelve, {3, 1, 5})
+        Dim run = Ui.Run(Sub(u) RaceTests.Open().btnPrint.PerformClick())
+        Assert.Equal({"印刷するレース結果がありません"}, run.Messages)
+    End Sub
+
+    <Fact>
+    Public Sub JVLinkSettingsPickTheDataFolderForTheRun()
+        Dim day As New RaceDay()
+        day.AddRace("06", 2, "1005", 1200, RaceTests.Six, {2, 1, 4})
+        Dim run = Ui.Run(Sub(u)
+                             Dim main = RaceTests.Open()
+                             u.Click("Browse For Folder", "OK")
+                             main.mnuConfJV.PerformClick()
+                             Dim other As New RaceDay()
+                             main.lstRace.SelectedIndex = 0
+                             main.btnGetRace.PerformClick()
+                             Assert.Equal(6, main.DataGridView.Rows.Count)
+                             u.Click("Browse For Folder", "Cancel")
+                             main.mnuConfJV.PerformClick()
+                         End Sub)
+        Assert.Equal({"JVSetUIPropertiesエラーコード：-100:"}, run.Messages)
+    End Sub
+
+    <Fact>
+    Public Sub ExitAsksFirstAndOkEndsTheProgram()
+        Dim day As New RaceDay()
+        Ui.Run(Sub(u)
+                   Dim main = RaceTests.Open()
+                   u.Click("終了 - 複将軍", "キャンセル")
+                   main.btnClose.PerformClick()
+                   Assert.True(main.Visible)
+                   u.Click("終了 - 複将軍", "OK")
+                   main.btnClose.PerformClick()
+                   Assert.True(main.IsDisposed)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AboutBoxShowsNameAndVersion()
+        Dim day As New RaceDay()
+        Dim shown As String = Nothing
+        Ui.Run(Sub(u)
+                   Dim main = RaceTests.Open()
+                   u.Click("バージョン情報", "OK", Sub(f) shown = Ui.Forms.Versioninfo.LabelProductName.Text & " " & Ui.Forms.Versioninfo.LabelVersion.Text)
+                   main.btnVersioninfo.PerformClick()
+               End Sub)
+        Assert.Equal("複将軍 バージョン 1.0.0.0", shown)
+    End Sub
+End Class
