@@ -7,7 +7,7 @@ Namespace AxJVDTLabLib
         Implements System.ComponentModel.ISupportInitialize
 
         ' The folder picked in JVSetUIProperties, for the rest of this run.
-        Private Shared pickedFolder As String
+        Private pickedFolder As String
 
         Private initialized As Boolean
         Private opened As Boolean
@@ -28,7 +28,7 @@ Namespace AxJVDTLabLib
         Public Sub EndInit() Implements System.ComponentModel.ISupportInitialize.EndInit
         End Sub
 
-        Private Shared Function DataFolder() As String
+        Private Function DataFolder() As String
             If pickedFolder IsNot Nothing Then Return pickedFolder
             Dim folder As String = Environment.GetEnvironmentVariable("JVLINK_DATA")
             If String.IsNullOrEmpty(folder) Then folder = Path.Combine(Environment.CurrentDirectory, "jvdata")
