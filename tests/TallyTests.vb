@@ -1,19 +1,20 @@
 ''' <summary>Job 5: the tally over all listed races.</summary>
 Public Class TallyTests
-    Private Shared Function TwoRaces() As String
+    ''' <summary>Two races; returns where the CSV goes.</summary>
+    Private Shared Function Races() As String
         Dim day As New RaceDay()
         day.AddRace("06", 2, "1005", 1200, RaceTests.Six, {2, 1, 4})
         day.AddRace("05", 11, "1540", 1600, RaceTests.Twelve, {3, 1, 5})
         Return Path.Combine(day.Folder, "result.csv")
     End Function
 
-    ''' <summary>Starts the tally from the menu, saving to csv; answer says what to do with the progress form.</summary>
-    Private Shared Function Tally(ByVal csv As String, ByVal runMode As Integer, Optional ByVal answer As Action(Of Form) = Nothing) As Ui
+    ''' <summary>Starts the tally from the menu, saving to csv, after prepare has seen the main window.</summary>
+    Private Shared Function Tally(ByVal csv As String, ByVal runMode As Integer, Optional ByVal prepare As Action(Of frmMain) = Nothing) As Ui
         Return Ui.Run(Sub(u)
                           Dim main = RaceTests.Open()
                           main.RunMode = runMode
                           u.Click("Save As", "Save", Sub(f) Ui.Find(Of ComboBox)(f, Function(c) c.Text = "result").Text = csv)
-                          If answer IsNot Nothing Then u.Answer(Function(f) TypeOf f Is ShukeiProgress, answer)
+                          If prepare IsNot Nothing Then prepare(main)
                           main.stripShukei.PerformClick()
                           Assert.True(main.btnGetRace.Enabled)
                       End Sub)
@@ -25,7 +26,7 @@ Public Class TallyTests
 
     <Fact>
     Public Sub TallyWritesAHeaderAndARowPerRunner()
-        Dim csv = TwoRaces()
+        Dim csv = Races()
         Dim run = Tally(csv, 1)
         Assert.Equal({"データの書き出しは完了しました"}, run.Messages)
         Dim lines = Rows(csv)
@@ -42,7 +43,7 @@ Public Class TallyTests
 
     <Fact>
     Public Sub TallyInRunModeThreePutsTheTableOnTheClipboard()
-        Dim csv = TwoRaces()
+        Dim csv = Races()
         Ui.Run(Sub(u) Clipboard.SetText("none"))
         Dim run = Tally(csv, 3)
         Dim table As String = Nothing
@@ -54,8 +55,13 @@ Public Class TallyTests
 
     <Fact>
     Public Sub CancelStopsTheTallyAfterTheCurrentRace()
-        Dim csv = TwoRaces()
-        Dim run = Tally(csv, 1, Sub(f) CType(f, ShukeiProgress).Cancel_Button.PerformClick())
+        Dim csv = Races()
+        ' The progress form is made when the file name is set; キャンセル is clicked as the first race begins.
+        Dim run = Tally(csv, 1, Sub(main) AddHandler main.filenameTextBox.TextChanged,
+                                    Sub()
+                                        Dim progress = Ui.Forms.ShukeiProgress
+                                        AddHandler progress.labelShukei.TextChanged, Sub() progress.BeginInvoke(New MethodInvoker(AddressOf progress.Cancel_Button.PerformClick))
+                                    End Sub)
         Assert.Equal({"データの書き出しは中断されました"}, run.Messages)
         Assert.Equal(1 + 6, Rows(csv).Length)
     End Sub

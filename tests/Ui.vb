@@ -4,8 +4,8 @@ Imports System.Threading
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
-''' Runs a test on a thread of its own, so that it gets new default form instances, and answers the
-''' modal windows that the program opens on the way: message boxes are noted and closed, and the
+''' Runs a test on the window thread with new default form instances, and answers the modal
+''' windows that the program opens on the way: message boxes are noted and closed, and the
 ''' other windows get what the test said for them.
 ''' </summary>
 Friend Class Ui
@@ -20,11 +20,32 @@ Friend Class Ui
         End Get
     End Property
 
-    ''' <summary>Runs body on a new STA thread with the answering timer going, and rethrows its failure.</summary>
+    ' Every test runs on this one STA thread: under Mono, window timers fire only on the thread that
+    ' first used the window system.
+    Private Shared ReadOnly work As New System.Collections.Concurrent.BlockingCollection(Of Action)
+    Private Shared ReadOnly windowThread As Thread = StartWindowThread()
+
+    Private Shared Function StartWindowThread() As Thread
+        Dim thread As New Thread(Sub()
+                                     For Each item As Action In work.GetConsumingEnumerable()
+                                         item()
+                                     Next
+                                 End Sub)
+        thread.IsBackground = True
+        thread.SetApartmentState(ApartmentState.STA)
+        thread.Start()
+        Return thread
+    End Function
+
+    ''' <summary>
+    ''' Runs body on the window thread with the answering timer going, then closes every window and
+    ''' drops the default form instances, so that the next test gets new ones; rethrows its failure.
+    ''' </summary>
     Public Shared Function Run(ByVal body As Action(Of Ui)) As Ui
         Dim ui As New Ui
         Dim failure As Exception = Nothing
-        Dim thread As New Thread(
+        Dim done As New ManualResetEventSlim()
+        work.Add(
             Sub()
                 Dim timer As New System.Windows.Forms.Timer With {.Interval = 50}
                 AddHandler timer.Tick, AddressOf ui.Answer
@@ -34,15 +55,17 @@ Friend Class Ui
                 Catch ex As Exception
                     failure = ex
                 Finally
-                    timer.Stop()
+                    timer.Dispose()
                     For Each form As Form In Application.OpenForms.Cast(Of Form)().ToArray()
                         form.Dispose()
                     Next
+                    For Each defaultForm In Forms.GetType().GetProperties()
+                        defaultForm.SetValue(Forms, Nothing)
+                    Next
+                    done.Set()
                 End Try
             End Sub)
-        thread.SetApartmentState(ApartmentState.STA)
-        thread.Start()
-        If Not thread.Join(TimeSpan.FromMinutes(1)) Then Throw New TimeoutException("the test's window thread did not end")
+        If Not done.Wait(TimeSpan.FromMinutes(1)) Then Throw New TimeoutException("the test's windows did not finish")
         If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
         Return ui
     End Function
