@@ -28,17 +28,16 @@ Public Class AutobetTests
                              Ui.Forms.frmMain.RunMode = 3
                              Dim main = RaceTests.Open()
                              main.labelRacecount.Text = "1"
-                             ' The form's waits are shortened: its first odds read comes 3 s from now, the second 0.2 s later.
+                             ' The form's waits are shortened: its first odds read comes 5 s from now, the second 0.2 s later.
                              Dim form = Ui.Forms.AutobetForm
                              Dim ahead As Integer = CInt((post - DateTime.Now).TotalMilliseconds)
-                             SetField(form, "timetoBeginGetOdds", ahead - 3000)
-                             SetField(form, "timetoVote", ahead - 3200)
+                             SetField(form, "timetoBeginGetOdds", ahead - 5000)
+                             SetField(form, "timetoVote", ahead - 5200)
                              u.Answer(Function(f) TypeOf f Is AutobetForm AndAlso u.Messages.Contains("finished"), Sub(f) f.Close())
                              main.BtnAutobet.PerformClick()
                          End Sub)
         Assert.Equal({"finished"}, run.Messages)
         Dim lines = File.ReadAllLines(bets, System.Text.Encoding.GetEncoding("Shift_JIS"))
-        For Each line In lines : Console.WriteLine(line) : Next
         Assert.NotEmpty(lines)
         Assert.All(lines, Sub(l) Assert.Matches("^" & post.ToString("yyyy/MM/dd") & ",05,11,(02,\d\d-00-00,400|05,\d\d-\d\d-00,100)$", l))
     End Sub
