@@ -532,11 +532,23 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub lnkIPAT_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lnkIPAT.Click
-        System.Diagnostics.Process.Start("http://www.ipat.jra.go.jp")
+        OpenPage("http://www.ipat.jra.go.jp")
     End Sub
 
     Private Sub lnkFukushogun_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lnkFukushogun.Click
-        System.Diagnostics.Process.Start("http://support.example")
+        OpenPage("http://support.example")
+    End Sub
+
+    ''' <summary>
+    ''' Opens the address in the desktop's browser. Mono on Linux refuses to open an address this
+    ''' way ("Cannot find the specified file"), so there it goes to xdg-open.
+    ''' </summary>
+    Private Sub OpenPage(ByVal url As String)
+        Try
+            System.Diagnostics.Process.Start(url)
+        Catch ex As System.ComponentModel.Win32Exception
+            System.Diagnostics.Process.Start("xdg-open", url)
+        End Try
     End Sub
 
     Private Sub btnPrint_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPrint.Click

@@ -1,6 +1,6 @@
 Imports System.Drawing.Printing
 
-''' <summary>Jobs 4, 7, 8 and 9: printing, the JV-Link settings, the exit dialog and the about box.</summary>
+''' <summary>Jobs 4, 7, 8, 9 and 10: printing, the JV-Link settings, the exit dialog, the about box and the web pages.</summary>
 Public Class MenuTests
     <Fact>
     Public Sub PrintDrawsTheSheetOfTheViewedRace()
@@ -69,5 +69,28 @@ Public Class MenuTests
                    main.btnVersioninfo.PerformClick()
                End Sub)
         Assert.Equal("複将軍 バージョン 1.0.0.0", shown)
+    End Sub
+
+    <Fact>
+    Public Sub WebLinksGoToTheDesktopsBrowser()
+        Dim day As New RaceDay()
+        ' A stand-in for the desktop's opener, first on PATH, notes the addresses it is given.
+        Dim opener = Path.Combine(day.Folder, "xdg-open")
+        Dim opened = Path.Combine(day.Folder, "opened.txt")
+        File.WriteAllText(opener, "#!/bin/sh" & vbLf & "echo ""$1"" >> '" & opened & "'" & vbLf)
+        Diagnostics.Process.Start("chmod", "+x " & opener).WaitForExit()
+        Dim searchPath As String = Environment.GetEnvironmentVariable("PATH")
+        Environment.SetEnvironmentVariable("PATH", day.Folder & ":" & searchPath)
+        Try
+            Ui.Run(Sub(u)
+                       Dim main = RaceTests.Open()
+                       main.lnkIPAT.PerformClick()
+                       main.lnkFukushogun.PerformClick()
+                       Ui.WaitUntil(Function() File.Exists(opened) AndAlso File.ReadAllLines(opened).Length = 2)
+                   End Sub)
+        Finally
+            Environment.SetEnvironmentVariable("PATH", searchPath)
+        End Try
+        Assert.Equal({"http://www.ipat.jra.go.jp", "http://support.example"}, File.ReadAllLines(opened))
     End Sub
 End Class
