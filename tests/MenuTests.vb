@@ -48,15 +48,26 @@ Public Class MenuTests
     <Fact>
     Public Sub ExitAsksFirstAndOkEndsTheProgram()
         Dim day As New RaceDay()
+        Dim stayed As Boolean
+        Dim okClick As New LoopClick("終了 - 複将軍", "OK")
         Ui.Run(Sub(u)
-                   Dim main = RaceTests.Open()
-                   u.Click("終了 - 複将軍", "キャンセル")
-                   main.btnClose.PerformClick()
-                   Assert.True(main.Visible)
-                   u.Click("終了 - 複将軍", "OK")
-                   main.btnClose.PerformClick()
+                   Dim main As frmMain = Ui.Forms.frmMain
+                   AddHandler main.Shown, Sub()
+                                              u.Click("終了 - 複将軍", "キャンセル")
+                                              main.btnClose.PerformClick()
+                                              stayed = main.Visible
+                                              Application.AddMessageFilter(okClick)
+                                              main.btnClose.PerformClick()
+                                          End Sub
+                   ' The program's own start runs the main window's message loop: OK has to end it.
+                   Try
+                       Global.複将軍.My.MyProject.Application.Run(New String() {})
+                   Finally
+                       Application.RemoveMessageFilter(okClick)
+                   End Try
                    Assert.True(main.IsDisposed)
                End Sub)
+        Assert.True(stayed)
     End Sub
 
     <Fact>

@@ -126,3 +126,29 @@ Friend Class Ui
         Loop
     End Sub
 End Class
+
+''' <summary>
+''' As a filter of window messages, clicks the button labelled button of the window titled title,
+''' once, from the message loop that shows it, where a user's click is handled too. (Under Mono a
+''' timer ticks inside the wait for the next message, where a quit that the click posts ends the
+''' dialog's loop instead of the program's.)
+''' </summary>
+Friend Class LoopClick
+    Implements IMessageFilter
+    Private ReadOnly title As String, button As String
+    Private clicked As Boolean
+
+    Public Sub New(ByVal title As String, ByVal button As String)
+        Me.title = title
+        Me.button = button
+    End Sub
+
+    Public Function PreFilterMessage(ByRef m As Message) As Boolean Implements IMessageFilter.PreFilterMessage
+        Dim form As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Visible AndAlso f.Text = title)
+        If form IsNot Nothing AndAlso Not clicked Then
+            clicked = True
+            Ui.Find(Of Button)(form, Function(b) b.Text = button).PerformClick()
+        End If
+        Return False
+    End Function
+End Class
