@@ -492,7 +492,7 @@ Partial Public Class frmMain
         For Uma2 = 1 To intHnum - intJikuuma - 1
             dataRow = New DataGridViewRow()
             dataRow.CreateCells(DataGridViewSanrenpuku)
-            dataRow.Height = 17
+            dataRow.Height = 18
             With dataRow
                 For Uma3 = 1 To intHnum - Uma2 - intJikuuma
                     If Uma3 > intJikuuma Then
@@ -611,7 +611,7 @@ Partial Public Class frmMain
             If Uma2 <> intJikuuma Then
                 dataRow = New DataGridViewRow()
                 dataRow.CreateCells(DataGridViewSanrentan)
-                dataRow.Height = 17
+                dataRow.Height = 18
                 With dataRow
                     For Uma3 = 1 To intHnum
                         If Uma3 <> intJikuuma Then

@@ -95,9 +95,11 @@ Public Class MenuTests
         Try
             Ui.Run(Sub(u)
                        Dim main = RaceTests.Open()
+                       ' Each opener runs on its own: the second link is clicked once the first has noted its address.
                        main.lnkIPAT.PerformClick()
+                       Ui.WaitUntil(Function() File.Exists(opened) AndAlso File.ReadAllLines(opened).Length = 1)
                        main.lnkFukushogun.PerformClick()
-                       Ui.WaitUntil(Function() File.Exists(opened) AndAlso File.ReadAllLines(opened).Length = 2)
+                       Ui.WaitUntil(Function() File.ReadAllLines(opened).Length = 2)
                    End Sub)
         Finally
             Environment.SetEnvironmentVariable("PATH", searchPath)
