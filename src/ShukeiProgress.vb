@@ -13,7 +13,7 @@ Public Class ShukeiProgress
     Public strBameibuff(2000) As String
     ''' <summary>
     ''' This is read once, when the form instance is created. A file name typed into frmMain after
-    ''' that is not seen by this dialog.
+    ''' that is not seen by this dialog; each tally gets a new instance, made after its file is chosen.
     ''' </summary>
     Public oFilename As String = frmMain.filenameTextBox.Text
     Dim RaceInfo As JVLink_Stluct.JV_RA_RACE
@@ -27,8 +27,8 @@ Public Class ShukeiProgress
     Dim prnString(0 To 28, 0 To 15) As String ' output用配列
 
     ''' <summary>
-    ''' This is public and never reset in this class, so it keeps adding up across races and across
-    ''' runs of the same instance.
+    ''' This is public and never reset in this class, so it keeps adding up across the races of a
+    ''' tally (each tally runs on a new instance).
     ''' </summary>
     Public clcExpectationFukusum As Single = 0
     Const lBuffSize As Long = 110000

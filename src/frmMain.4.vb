@@ -720,6 +720,8 @@ Partial Public Class frmMain
         ShukeiProgress.prgbarShukei.Minimum = 0
         ' ShowDialog blocks until the progress form closes; only then is the button re-enabled.
         ShukeiProgress.ShowDialog()
+        ' Closing only hides a modal form: disposing it lets the next tally run on a new instance.
+        ShukeiProgress.Dispose()
         btnGetRace.Enabled = True
     End Sub
 

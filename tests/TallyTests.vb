@@ -42,6 +42,23 @@ Public Class TallyTests
     End Sub
 
     <Fact>
+    Public Sub SecondTallyInTheSameRunWritesItsOwnFile()
+        Dim first = Races()
+        Dim second = Path.Combine(Path.GetDirectoryName(first), "second.csv")
+        Dim run = Ui.Run(Sub(u)
+                             Dim main = RaceTests.Open()
+                             For Each csv In {first, second}
+                                 ' The name box holds the last file chosen, as a bare name.
+                                 u.Click("Save As", "Save", Sub(f) Ui.Find(Of ComboBox)(f, Function(c) c.Text.StartsWith("result")).Text = csv)
+                                 main.stripShukei.PerformClick()
+                             Next
+                         End Sub)
+        Assert.Equal({"データの書き出しは完了しました", "データの書き出しは完了しました"}, run.Messages)
+        Assert.Equal(1 + 6 + 12, Rows(first).Length)
+        Assert.Equal(1 + 6 + 12, Rows(second).Length)
+    End Sub
+
+    <Fact>
     Public Sub TallyInRunModeThreePutsTheTableOnTheClipboard()
         Dim csv = Races()
         Ui.Run(Sub(u) Clipboard.SetText("none"))
