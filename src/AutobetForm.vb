@@ -251,7 +251,7 @@ Public Class AutobetForm
 
                 prgbarShukei.Value = prgbarShukei.Value + 1
 
-                labelAutobet.Text = "全自動投票を行っています (" & (i + 1) & "/" & racecount & ")"
+                labelAutobet.Text = "全自動投票を行っています (" & (raceindex + 1) & "/" & racecount & ")"
 
                 Dim nywday As String = Mid(frmMain.lstRace.Items(raceindex), 1, 8)
                 Dim readdd As String = Mid(frmMain.lstRace.Items(raceindex), 1, 8) + Mid(frmMain.lstRace.Items(raceindex), 13, 2) + Mid(frmMain.lstRace.Items(raceindex), 25, 2)
@@ -318,10 +318,10 @@ Public Class AutobetForm
 
                 frmMain.DMget(nywday, purehour, nowhour, haiti, count)
 
-                ' A count of 1 from DMget means the data could not be read.
+                ' A count of 1 from DMget means the data could not be read; the race is skipped.
                 If count = 1 Then
                     MsgBox("データが取得できませんでした")
-                    Exit Sub
+                    Exit Try
                 End If
 
                 frmMain.SouhaTimeget(nywday, purehour, nowhour, syukeitime, odddaynext, nowRacenum)
@@ -479,7 +479,7 @@ Public Class AutobetForm
                     For i = 1 To HorseCount
                         For j = 1 To HorseCount
 
-                            For k = i To HorseCount
+                            For k = 1 To HorseCount
                                 If clcsanrentan(i, j, k) > Val(ExpectationBoundSanrentan.Text) And odbsanrentan(i, j, k) < Val(HigherBoundsanrentan.Text) And odbsanrentan(i, j, k) > Val(LowerBoundSanrentan.Text) Then
                                     concatodds = concatodds & Mid(frmMain.lstRace.Items(raceindex), 1, 4) & "/" & Mid(frmMain.lstRace.Items(raceindex), 5, 2) & "/" & Mid(frmMain.lstRace.Items(raceindex), 7, 2) & "," & Mid(frmMain.lstRace.Items(raceindex), 13, 2) & "," & Mid(frmMain.lstRace.Items(raceindex), 25, 2) & "," & "08," & i.ToString("00") & "-" & j.ToString("00") & "-" & k.ToString("00") & "," & BetAmountSanrentan.Text & vbCrLf
                                     tohyokaisu += 1
@@ -505,10 +505,10 @@ Public Class AutobetForm
         Catch ex As Exception
             Debugger.Break()
             MsgBox("例外が発生しました。強制終了します")
-
+            exitflag = 1
         End Try
-        ' Runs after both success and exception, so the race is counted as handled and the Shown
-        ' loop moves on.
+        ' Runs after both success and exception, so the race is counted as handled; after an
+        ' exception exitflag ends the Shown loop.
         raceindex += 1
         waitflag = 0
 

@@ -182,6 +182,7 @@ Public Class ShukeiProgress
             For writer = 1 To HorseCount
                 clcExpectationFuku(writer) = 0
                 For wtr = 1 To HorseCount
+                    clcExpectationWakuren(writer, wtr) = 0
                     clcExpectationUmaren(writer, wtr) = 0
                     clcExpectationWide(writer, wtr) = 0
                     clcExpectationUmatan(writer, wtr) = 0
@@ -249,12 +250,13 @@ Public Class ShukeiProgress
             frmMain.Tanshop1calc(HorseCount, sijirituTan, kakurituByTan)
             frmMain.Tanshop2calc(HorseCount, sijirituUmatan, kakurituByUmatan)
             frmMain.Tanshop2calc(HorseCount, sijirituSanrentan, kakurituBySanrentan)
-            ' The mining probability is computed in the order given by sortIndex. Both
-            ' kakurituByMining and miningData are then put back through sortIndex, so each index
-            ' is again the horse number used by the CSV rows and the tallies.
+            ' The mining probability is computed in the order given by sortIndex.
+            ' kakurituByMining, miningSpeed and miningData are then put back through sortIndex, so
+            ' each index is again the horse number used by the CSV rows and the tallies.
             frmMain.sorting(HorseCount, miningData, sortIndex)
             frmMain.TanshopMining(HorseCount, miningData, kyori, miningSpeed, kakurituByMining)
             frmMain.sortingback(HorseCount, kakurituByMining, sortIndex)
+            frmMain.sortingback(HorseCount, miningSpeed, sortIndex)
             frmMain.sortingback(HorseCount, miningData, sortIndex)
 
             kakurituTan = module_clcTanshop(odds, wariuma, kakurituByTan, kakurituByUmatan, kakurituBySanrentan, kakurituByMining)

@@ -52,7 +52,7 @@ Partial Public Class frmMain
     Private Sub frmMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim invstep2 As Integer
         Dim invstep0 As Integer
-        Dim invstep1 As Integer
+        Dim invstep1 As Integer = invstep
         Dim i As Integer
         Dim result As Long
         Dim strString As String
@@ -142,7 +142,7 @@ Partial Public Class frmMain
                         strFileName = New String(vbNullChar, lNameSize)
                         result = Me.AxJVLink1.JVRead(strBuff, 110000, strFileName)
 
-                        ' A zero result ends the read, and the listed negative codes stop it with
+                        ' A zero result ends the read, and every other negative code stops it with
                         ' a message. -1 and -3 just loop to the next call.
                         Select Case result
                             Case 0
@@ -182,6 +182,9 @@ Partial Public Class frmMain
                                         ' Record types other than RA and SE go to JVSkip.
                                         AxJVLink1.JVSkip()
                                 End Select
+                            Case Else
+                                MsgBox("JVReadエラー：" & result)
+                                Exit Do
                         End Select
                     Loop
                 End If
@@ -200,8 +203,8 @@ Partial Public Class frmMain
 
         Catch ex As Exception
             ' Any exception in the read (for example more than 201 races or more than 2000 horse
-            ' records) leaves Load here, before JVClose, so btnGetRace stays disabled.
-            Exit Sub
+            ' records) is shown and lists no race; JVClose still runs and btnGetRace is enabled.
+            MsgBox("レース情報を取得できませんでした：" & ex.Message)
         End Try
 
         ' This is reached whether or not JVOpen succeeded.
@@ -323,6 +326,8 @@ Partial Public Class frmMain
             HorseCount = Val(Mid(lstRace.SelectedItem, 37, 2))
 
             'スタートポイントの決定
+            ' Names of the race viewed before are cleared first.
+            Array.Clear(strBamei, 0, strBamei.Length)
             For icount = 1 To 1999
                 ' Names are stored from index 1 in read order, so strBamei(n) lines up with the
                 ' other 1-based per-horse arrays.
@@ -332,8 +337,9 @@ Partial Public Class frmMain
                 End If
             Next icount
 
-            ' Only indices up to HorseCount are cleared. A HorseCount above 19 goes past the
-            ' bounds of the three-way arrays.
+            ' Only indices up to HorseCount are cleared, and the 8 by 8 frame table whole. A
+            ' HorseCount above 19 goes past the bounds of the three-way arrays.
+            Array.Clear(clcExpectationWakuren, 0, clcExpectationWakuren.Length)
             For icount = 1 To HorseCount
                 clcExpectationFuku(icount) = 0
                 For ycount = 1 To HorseCount
@@ -495,6 +501,11 @@ Partial Public Class frmMain
             prnString(0, 8) = "|複勝買い目"
 
 
+            ' The frame and place-bet columns are the ones the 単勝複勝 grid shows.
+            For icount = 1 To HorseCount
+                nsort(icount) = DataGridView(0, icount - 1).Value
+                strandagai(icount) = DataGridView(7, icount - 1).Value
+            Next icount
             ' Print rows 1 to 18 are always written whatever HorseCount is. Row 0 holds the
             ' headers.
             For icount = 1 To 18
@@ -557,10 +568,12 @@ Partial Public Class frmMain
         If clcExpectationFukusum = 0 Then
             MsgBox("印刷するレース結果がありません")
         Else
-            ' A new PrinterSettings each time makes the dialog start from default settings.
+            ' A new PrinterSettings each time makes the dialog start from default settings; the
+            ' document prints with the settings chosen there.
             PrintDialog1.PrinterSettings = New PrinterSettings
             res = PrintDialog1.ShowDialog
             If res = DialogResult.OK Then
+                PrintDocument1.PrinterSettings = PrintDialog1.PrinterSettings
                 PrintDocument1.Print()
             End If
         End If

@@ -9,6 +9,7 @@ Partial Public Class frmMain
         ' Relative path, so the file is looked up in the current working directory.
         p = Image.FromFile("fukushogun.bmp")
         e.Graphics.DrawImage(p, e.MarginBounds.Left, e.MarginBounds.Top)
+        p.Dispose()
         Dim wfont As New Font("MS UI Gothic", 10)
 
         e.Graphics.DrawString(prnString(0, 0), New Font("MS UI Gothic", 12), Brushes.Black, e.MarginBounds.Left, e.MarginBounds.Top + 60)
@@ -26,6 +27,7 @@ Partial Public Class frmMain
             e.Graphics.DrawString("|", wfont, Brushes.Black, e.MarginBounds.Left + 560, e.MarginBounds.Top + i * 30 + 90)
         Next i
         e.Graphics.DrawString(prnString(19, 0), New Font("MS UI Gothic", 12), Brushes.Black, e.MarginBounds.Left, e.MarginBounds.Top + 570 + 90)
+        wfont.Dispose()
 
     End Sub
 
@@ -183,7 +185,7 @@ Partial Public Class frmMain
                 tilde(1) = tilde(1) - tilde(P)
             Next P
 
-            estim(1) = truep(P) - tilde(1)
+            estim(1) = truep(1) - tilde(1)
 
             error2 = 0
 
@@ -226,7 +228,6 @@ Partial Public Class frmMain
                 Next S
                 zeta(P) = zeta(P) + 2 / num
             Next P
-            MsgBox(zeta(2))
 
 
             ' Shifts rows and columns 2..Hnum to 0..Hnum-2, because inversematrix works on indices

@@ -358,8 +358,8 @@ Partial Public Class frmMain
                         strOddsTan = ods(Uma2, Uma1).ToString("####.0")
                     End If
 
-                    .Cells(Uma2 - 1).Value = strUma1 & " ■" & strOddsTan & " " & buffAnalystStarCount(Uma1, Uma2)
-                    .Cells(Uma2 - 1).Style.ForeColor = ForeColor(Uma1, Uma2)
+                    .Cells(Uma2 - 1).Value = strUma1 & " ■" & strOddsTan & " " & buffAnalystStarCount(Uma2, Uma1)
+                    .Cells(Uma2 - 1).Style.ForeColor = ForeColor(Uma2, Uma1)
                 Next
             End With
             DataGridViewUmatan.Rows.Add(dataRow)

@@ -89,6 +89,9 @@ Partial Public Class frmMain
 							odsFukuhighbuff(i + 1) = Val(JV_O1_ODDS_TANFUKUWAKU.OddsFukusyoInfo(i).OddsHigh) / 10
 						Next 
 					End If
+				Case Else
+					MsgBox("JVReadエラー：" & retcode)
+					Exit Do
 			End Select
 		Loop 
 		
@@ -322,6 +325,9 @@ Partial Public Class frmMain
 							Next i
 						End If
 					End If
+				Case Else
+					MsgBox("JVReadエラー：" & retcode)
+					Exit Do
 			End Select
 		Loop 
 		
@@ -399,6 +405,9 @@ Partial Public Class frmMain
 							Next 
 						End If
 					End If
+				Case Else
+					MsgBox("JVReadエラー：" & retcode)
+					Exit Do
 			End Select
 		Loop 
 		
@@ -455,6 +464,8 @@ Partial Public Class frmMain
 							If Timebuff(umaban) > 0 Then Speedbuff(umaban) = kyori / Timebuff(umaban)
 						End If
 					End If
+				Case Else
+					Exit Do
 			End Select
 		Loop
 		
@@ -667,6 +678,8 @@ Partial Public Class frmMain
 							Next 
 						End If
 					End If
+				Case Else
+					Exit Do
 			End Select
 		Loop
 		'JVLinkを停止する

@@ -10,7 +10,7 @@ Module standardModule
             If IsNumeric(v) Then
                 If v > maxVal Then maxVal = v
             Else
-                maxVal = module_getMax(v)
+                maxVal = Math.Max(maxVal, module_getMax(v))
             End If
         Next
         module_getMax = maxVal
@@ -261,7 +261,7 @@ Module standardModule
         For i = 1 To Hnum
             Uma1(i) = UmabanToWakuban(Hnum, i)
         Next i
-        For i = HorseCount To 1 Step -1
+        For i = Hnum To 1 Step -1
             w(i) = winp(i - zenhan(i))
             ' Scratched horses get zero so they add nothing to any gate pair.
             If torikesiflag(i) = 1 Then w(i) = 0
@@ -700,6 +700,8 @@ Module standardModule
                 For k = 1 To HorseCount
                     odsSanrenpukubuff(i - Kouhan(i), j, k) = odsSanrenpukubuff(i, j, k) : odsSanrenpukubuff(j, i - Kouhan(i), k) = odsSanrenpukubuff(j, i, k)
                     odsSanrenpukubuff(j, k, i - Kouhan(i)) = odsSanrenpukubuff(j, k, i)
+                    odsSanrentanbuff(i - Kouhan(i), j, k) = odsSanrentanbuff(i, j, k) : odsSanrentanbuff(j, i - Kouhan(i), k) = odsSanrentanbuff(j, i, k)
+                    odsSanrentanbuff(j, k, i - Kouhan(i)) = odsSanrentanbuff(j, k, i)
                 Next k
             Next j
         Next i
