@@ -10,8 +10,14 @@ Public Class MenuTests
         Dim run = Ui.Run(Sub(u)
                              Dim main = RaceTests.Open(0)
                              main.PrintDocument1.PrintController = preview
-                             u.Click("Print", "OK")
+                             u.Click("Print", "OK", Sub(f) Ui.Find(Of NumericUpDown)(f, Function(n) True).Value = 2)
                              main.btnPrint.PerformClick()
+                             Assert.Equal(2S, main.PrintDocument1.PrinterSettings.Copies)
+                             ' The sheet's frame and place-bet columns are the grid's.
+                             Dim sheet = CType(GetType(frmMain).GetField("prnString", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(main), String(,))
+                             Assert.Equal("|5", sheet(6, 1))
+                             Assert.Equal("|" & CStr(main.DataGridView(7, 5).Value), sheet(6, 8))
+                             Assert.StartsWith("|★", sheet(6, 8))
                          End Sub)
         Assert.Empty(run.Messages)
         Dim pages = preview.GetPreviewPageInfo()

@@ -51,6 +51,21 @@ Public Class RaceTests
     End Sub
 
     <Fact>
+    Public Sub RaceCardBeyondTheNameTableIsReported()
+        Dim day As New RaceDay()
+        day.AddRace("06", 2, "1005", 1200, Six, {2, 1, 4})
+        ' 2006 runner records, more than the 2000 that the program keeps.
+        Dim card = Path.Combine(day.Folder, "RACE" & day.Day & ".txt")
+        File.AppendAllLines(card, Enumerable.Repeat(File.ReadAllLines(card)(1), 2000))
+        Dim run = Ui.Run(Sub(u)
+                             Dim main = Open()
+                             Assert.Equal(0, main.lstRace.Items.Count)
+                             Assert.True(main.btnGetRace.Enabled)
+                         End Sub)
+        Assert.StartsWith("レース情報を取得できませんでした：", Assert.Single(run.Messages))
+    End Sub
+
+    <Fact>
     Public Sub RaceViewOfTwelveFillsEveryGrid()
         Dim day As New RaceDay()
         day.AddRace("05", 11, "1540", 1600, Twelve, {3, 1, 5})
@@ -73,6 +88,11 @@ Public Class RaceTests
                    Assert.StartsWith("2 ■7.4 ★", CStr(main.DataGridViewUmaren.Rows(0).Cells(0).Value))
                    Assert.StartsWith("2 ■2.4-3.7 ★", CStr(main.DataGridViewWide.Rows(0).Cells(0).Value))
                    Assert.Equal(12, main.DataGridViewUmatan.Rows.Count)
+                   ' At the same odds, 1 then 12 is worth more than 12 then 1, and each cell shows its own pair's stars.
+                   Dim oneThenTwelve = CStr(main.DataGridViewUmatan(0, 11).Value), twelveThenOne = CStr(main.DataGridViewUmatan(11, 0).Value)
+                   Assert.StartsWith("12 ■220.5 ★", oneThenTwelve)
+                   Assert.StartsWith(" 1 ■220.5 ★", twelveThenOne)
+                   Assert.True(oneThenTwelve.Last() > twelveThenOne.Last(), oneThenTwelve & " / " & twelveThenOne)
                    Assert.Equal(Color.LightPink, main.DataGridViewUmaren(0, 1).Style.BackColor)
                    Assert.Equal(12, main.JikuumaSanrentan.Items.Count)
                    Assert.Equal(10, TrioAxis(main).Items.Count)
@@ -111,13 +131,19 @@ Public Class RaceTests
         Dim day As New RaceDay()
         day.AddRace("05", 11, "1540", 1600, {3.5, 4.2, 6.8, 0, 12.0, 15.5, 21.0, 28.0, 35.0}, {3, 1, 5})
         Ui.Run(Sub(u)
-                   Dim grid = Open(0).DataGridView
+                   Dim main = Open(0)
+                   Dim grid = main.DataGridView
                    Assert.Equal(9, grid.Rows.Count)
                    Dim win = Cells(grid, 5).Select(Function(c) CDbl(c)).ToArray()
                    Assert.Equal(0, win(3))
                    Assert.Equal("0.0000", Cells(grid, 6)(3))
                    Assert.InRange(win.Sum(), 0.99, 1.01)
                    Assert.All(win.Where(Function(p, i) i <> 3), Sub(p) Assert.True(p > 0))
+                   ' The trifecta 5-6-7 keeps its own odds: column and row of horses 6 and 7, with axis 5 left out.
+                   main.SanrenpukuJikuuma.SelectedTab = main.三連単
+                   main.JikuumaSanrentan.SelectedIndex = 4
+                   main.BtnJikuumaSanrentan.PerformClick()
+                   Assert.StartsWith(" 7 ■3255.0 ★", CStr(main.DataGridViewSanrentan(4, 5).Value))
                End Sub)
     End Sub
 

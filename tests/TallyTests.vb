@@ -35,6 +35,11 @@ Public Class TallyTests
         Dim first = lines(1).Split(","c).Select(Function(c) c.Trim()).ToArray()
         Assert.Equal({"20240601", "中山", "02R", "1200m", "06", "1", "2.1", "2", "1.1"}, first.Take(9).ToArray())
         Assert.Equal("200", first(17))
+        ' Mining speeds by horse, against the slowest mining time, horse 6's.
+        Dim speeds = lines.Skip(1).Take(6).Select(Function(l) CDbl(l.Split(","c)(9))).ToArray()
+        Assert.Equal(0, speeds(5))
+        Assert.Equal(speeds.OrderByDescending(Function(s) s).ToArray(), speeds)
+        Assert.InRange(speeds(0), 0.13, 0.14)
         Dim third = lines(3 + 6).Split(","c).Select(Function(c) c.Trim()).ToArray()
         Assert.Equal({"20240601", "東京", "11R", "1600m", "12", "3", "6.8"}, third.Take(7).ToArray())
         Assert.Equal("350", third(15))
