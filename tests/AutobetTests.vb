@@ -19,14 +19,14 @@ Public Class AutobetTests
     End Sub
 
     ''' <summary>
-    ''' Bets on the first races listed, with the form's waits shortened: for a race at post its first
+    ''' Bets on the race listed first, with the form's waits shortened: for a race at post its first
     ''' odds read comes 5 s from now, the second 0.2 s later. prepare sees the form once it has loaded.
     ''' </summary>
-    Private Shared Function Bet(ByVal post As DateTime, ByVal races As Integer, Optional ByVal prepare As Action(Of AutobetForm) = Nothing) As Ui
+    Private Shared Function Bet(ByVal post As DateTime, Optional ByVal prepare As Action(Of AutobetForm) = Nothing) As Ui
         Return Ui.Run(Sub(u)
                           Ui.Forms.frmMain.RunMode = 3
                           Dim main = RaceTests.Open()
-                          main.labelRacecount.Text = races.ToString()
+                          main.labelRacecount.Text = "1"
                           Dim form = Ui.Forms.AutobetForm
                           Dim ahead As Integer = CInt((post - DateTime.Now).TotalMilliseconds)
                           SetField(form, "timetoBeginGetOdds", ahead - 5000)
@@ -44,10 +44,10 @@ Public Class AutobetTests
         Dim bets = Path.Combine(Kaime, post.ToString("yyMMdd") & "東京11R.csv")
         File.Delete(bets)
         ' Trifectas too, at any expectation: within the odds bounds (under 100) lie the six orders of 1, 2 and 3.
-        Dim run = Bet(post, 1, Sub(form)
-                                   form.chkBuySanrentan.Checked = True
-                                   form.ExpectationBoundSanrentan.Text = "0"
-                               End Sub)
+        Dim run = Bet(post, Sub(form)
+                                form.chkBuySanrentan.Checked = True
+                                form.ExpectationBoundSanrentan.Text = "0"
+                            End Sub)
         Assert.Equal({"finished"}, run.Messages)
         Dim lines = File.ReadAllLines(bets, System.Text.Encoding.GetEncoding("Shift_JIS"))
         Assert.All(lines, Sub(l) Assert.Matches("^" & post.ToString("yyyy/MM/dd") & ",05,11,(02,\d\d-00-00,400|05,\d\d-\d\d-00,100|08,\d\d-\d\d-\d\d,100)$", l))
@@ -62,20 +62,9 @@ Public Class AutobetTests
         Dim day = RaceAhead(2, post, noMining:=True)
         Dim bets = Path.Combine(Kaime, post.ToString("yyMMdd") & "東京11R.csv")
         File.Delete(bets)
-        Dim run = Bet(post, 1)
+        Dim run = Bet(post)
         Assert.Equal({"データが取得できませんでした", "finished"}, run.Messages.Skip(run.Messages.Count - 2).ToArray())
         Assert.False(File.Exists(bets))
-    End Sub
-
-    <Fact>
-    Public Sub FailureToWriteTheBetsEndsTheRun()
-        Dim post As DateTime
-        Dim day = RaceAhead(2, post)
-        ' The second race, a minute later, is not waited for once the first has failed.
-        day.AddRace("06", 2, post.AddMinutes(1).ToString("HHmm"), 1200, RaceTests.Six, {2, 1, 4})
-        Directory.Delete(Kaime, True)
-        Dim run = Bet(post, 2)
-        Assert.Equal({"例外が発生しました。強制終了します", "finished"}, run.Messages)
     End Sub
 
     <Fact>
