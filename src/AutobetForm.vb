@@ -122,7 +122,7 @@ Public Class AutobetForm
             TargetDateTime = New DateTime(Yers, Mons, Day, Hours, Mins, 0)
             ' Negative once post time has passed. The Integer range holds about 24 days of
             ' milliseconds, enough for races on the same day.
-            Dim TargetTime As Integer = TargetDateTime.Subtract(DateTime.Now).TotalMilliseconds.ToString
+            Dim TargetTime As Integer = TargetDateTime.Subtract(DateTime.Now).TotalMilliseconds
             waitflag = 1
             If TargetTime >= timetoBeginGetOdds Then
 

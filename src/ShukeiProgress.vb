@@ -338,122 +338,122 @@ Public Class ShukeiProgress
                 color(writer) = "#000000"
                 ' Above 100% is blue and below 65% is red. The red test runs second, but the two
                 ' ranges cannot overlap.
-                If CDbl(ZennumHRFuku(writer)) / NumHRFuku(writer) > 100 Then
+                If ZennumHRFuku(writer) / NumHRFuku(writer) > 100 Then
                     color(writer) = "#0000FF"
                 End If
-                If CDbl(ZennumHRFuku(writer)) / NumHRFuku(writer) < 65 Then
+                If ZennumHRFuku(writer) / NumHRFuku(writer) < 65 Then
                     color(writer) = "#FF0000"
                 End If
             Next
             ' Bands 5 down to 1 are shown as percentages, and band 0 only as a count.
             resulthtml = vbTab & "<tr>" & vbCrLf & vbTab & "<td bordercolor=""#99FF33"" bgcolor=""#FFFF99"">1/5,6</td>" & vbCrLf & _
-             vbTab & "<td><span class=""style7""><font color=""" & color(5) & """>" & (CDbl(ZennumHRFuku(5)) / NumHRFuku(5)).ToString("###.0") & "%</font></span>/" & NumHRFuku(5).ToString & "頭</td>" & vbCrLf & _
-             vbTab & "<td><span class=""style7""><font color=""" & color(4) & """>" & (CDbl(ZennumHRFuku(4)) / NumHRFuku(4)).ToString("###.0") & "%</font></span>/" & NumHRFuku(4).ToString & "頭</td>" & vbCrLf & _
-             vbTab & "<td><span class=""style7""><font color=""" & color(3) & """>" & (CDbl(ZennumHRFuku(3)) / NumHRFuku(3)).ToString("###.0") & "%</font></span>/" & NumHRFuku(3).ToString & "頭</td>" & vbCrLf & _
-             vbTab & "<td><span class=""style7""><font color=""" & color(2) & """>" & (CDbl(ZennumHRFuku(2)) / NumHRFuku(2)).ToString("###.0") & "%</font></span>/" & NumHRFuku(2).ToString & "頭</td>" & vbCrLf & _
-             vbTab & "<td><span class=""style7""><font color=""" & color(1) & """>" & (CDbl(ZennumHRFuku(1)) / NumHRFuku(1)).ToString("###.0") & "%</font></span>/" & NumHRFuku(1).ToString & "頭</td>" & vbCrLf & _
+             vbTab & "<td><span class=""style7""><font color=""" & color(5) & """>" & (ZennumHRFuku(5) / NumHRFuku(5)).ToString("###.0") & "%</font></span>/" & NumHRFuku(5).ToString & "頭</td>" & vbCrLf & _
+             vbTab & "<td><span class=""style7""><font color=""" & color(4) & """>" & (ZennumHRFuku(4) / NumHRFuku(4)).ToString("###.0") & "%</font></span>/" & NumHRFuku(4).ToString & "頭</td>" & vbCrLf & _
+             vbTab & "<td><span class=""style7""><font color=""" & color(3) & """>" & (ZennumHRFuku(3) / NumHRFuku(3)).ToString("###.0") & "%</font></span>/" & NumHRFuku(3).ToString & "頭</td>" & vbCrLf & _
+             vbTab & "<td><span class=""style7""><font color=""" & color(2) & """>" & (ZennumHRFuku(2) / NumHRFuku(2)).ToString("###.0") & "%</font></span>/" & NumHRFuku(2).ToString & "頭</td>" & vbCrLf & _
+             vbTab & "<td><span class=""style7""><font color=""" & color(1) & """>" & (ZennumHRFuku(1) / NumHRFuku(1)).ToString("###.0") & "%</font></span>/" & NumHRFuku(1).ToString & "頭</td>" & vbCrLf & _
              vbTab & "<td width=""65"">" & NumHRFuku(0).ToString & "頭</td>" & vbCrLf & vbTab & "</tr>"
 
             For writer = 1 To 5
                 color(writer) = "#000000"
-                If CDbl(ZennumHRWakuren(writer)) / NumHRWakuren(writer) > 100 Then
+                If ZennumHRWakuren(writer) / NumHRWakuren(writer) > 100 Then
                     color(writer) = "#0000FF"
                 End If
-                If CDbl(ZennumHRWakuren(writer)) / NumHRWakuren(writer) < 65 Then
+                If ZennumHRWakuren(writer) / NumHRWakuren(writer) < 65 Then
                     color(writer) = "#FF0000"
                 End If
             Next
             resulthtml = resulthtml & vbTab & "<tr>" & vbCrLf & vbTab & "<td bordercolor=""#99FF33"" bgcolor=""#FFFF99"">1/5,6</td>" & vbCrLf & _
-             vbTab & "<td><span class=""style7""><font color=""" & color(5) & """>" & (CDbl(ZennumHRWakuren(5)) / NumHRWakuren(5)).ToString("###.0") & "%</font></span>/" & NumHRWakuren(5).ToString & "頭</td>" & vbCrLf & _
-             vbTab & "<td><span class=""style7""><font color=""" & color(4) & """>" & (CDbl(ZennumHRWakuren(4)) / NumHRWakuren(4)).ToString("###.0") & "%</font></span>/" & NumHRWakuren(4).ToString & "頭</td>" & vbCrLf & _
-             vbTab & "<td><span class=""style7""><font color=""" & color(3) & """>" & (CDbl(ZennumHRWakuren(3)) / NumHRWakuren(3)).ToString("###.0") & "%</font></span>/" & NumHRWakuren(3).ToString & "頭</td>" & vbCrLf & _
-             vbTab & "<td><span class=""style7""><font color=""" & color(2) & """>" & (CDbl(ZennumHRWakuren(2)) / NumHRWakuren(2)).ToString("###.0") & "%</font></span>/" & NumHRWakuren(2).ToString & "頭</td>" & vbCrLf & _
-             vbTab & "<td><span class=""style7""><font color=""" & color(1) & """>" & (CDbl(ZennumHRWakuren(1)) / NumHRWakuren(1)).ToString("###.0") & "%</font></span>/" & NumHRWakuren(1).ToString & "頭</td>" & vbCrLf & _
+             vbTab & "<td><span class=""style7""><font color=""" & color(5) & """>" & (ZennumHRWakuren(5) / NumHRWakuren(5)).ToString("###.0") & "%</font></span>/" & NumHRWakuren(5).ToString & "頭</td>" & vbCrLf & _
+             vbTab & "<td><span class=""style7""><font color=""" & color(4) & """>" & (ZennumHRWakuren(4) / NumHRWakuren(4)).ToString("###.0") & "%</font></span>/" & NumHRWakuren(4).ToString & "頭</td>" & vbCrLf & _
+             vbTab & "<td><span class=""style7""><font color=""" & color(3) & """>" & (ZennumHRWakuren(3) / NumHRWakuren(3)).ToString("###.0") & "%</font></span>/" & NumHRWakuren(3).ToString & "頭</td>" & vbCrLf & _
+             vbTab & "<td><span class=""style7""><font color=""" & color(2) & """>" & (ZennumHRWakuren(2) / NumHRWakuren(2)).ToString("###.0") & "%</font></span>/" & NumHRWakuren(2).ToString & "頭</td>" & vbCrLf & _
+             vbTab & "<td><span class=""style7""><font color=""" & color(1) & """>" & (ZennumHRWakuren(1) / NumHRWakuren(1)).ToString("###.0") & "%</font></span>/" & NumHRWakuren(1).ToString & "頭</td>" & vbCrLf & _
              vbTab & "<td width=""65"">" & NumHRWakuren(0).ToString & "頭</td>" & vbCrLf & vbTab & "</tr>"
 
             For writer = 1 To 5
                 color(writer) = "#000000"
-                If CDbl(ZennumHRUmaren(writer)) / NumHRUmaren(writer) > 100 Then
+                If ZennumHRUmaren(writer) / NumHRUmaren(writer) > 100 Then
                     color(writer) = "#0000FF"
                 End If
-                If CDbl(ZennumHRUmaren(writer)) / NumHRUmaren(writer) < 65 Then
+                If ZennumHRUmaren(writer) / NumHRUmaren(writer) < 65 Then
                     color(writer) = "#FF0000"
                 End If
             Next
             resulthtml = resulthtml & vbTab & "<tr>" & vbCrLf & vbTab & "<td bordercolor=""#99FF33"" bgcolor=""#FFFF99"">1/5,6</td>" & vbCrLf & _
-             vbTab & "<td><span class=""style7""><font color=""" & color(5) & """>" & (CDbl(ZennumHRUmaren(5)) / NumHRUmaren(5)).ToString("###.0") & "%</font></span>/" & NumHRUmaren(5).ToString & "頭</td>" & vbCrLf & _
-             vbTab & "<td><span class=""style7""><font color=""" & color(4) & """>" & (CDbl(ZennumHRUmaren(4)) / NumHRUmaren(4)).ToString("###.0") & "%</font></span>/" & NumHRUmaren(4).ToString & "頭</td>" & vbCrLf & _
-             vbTab & "<td><span class=""style7""><font color=""" & color(3) & """>" & (CDbl(ZennumHRUmaren(3)) / NumHRUmaren(3)).ToString("###.0") & "%</font></span>/" & NumHRUmaren(3).ToString & "頭</td>" & vbCrLf & _
-             vbTab & "<td><span class=""style7""><font color=""" & color(2) & """>" & (CDbl(ZennumHRUmaren(2)) / NumHRUmaren(2)).ToString("###.0") & "%</font></span>/" & NumHRUmaren(2).ToString & "頭</td>" & vbCrLf & _
-             vbTab & "<td><span class=""style7""><font color=""" & color(1) & """>" & (CDbl(ZennumHRUmaren(1)) / NumHRUmaren(1)).ToString("###.0") & "%</font></span>/" & NumHRUmaren(1).ToString & "頭</td>" & vbCrLf & _
+             vbTab & "<td><span class=""style7""><font color=""" & color(5) & """>" & (ZennumHRUmaren(5) / NumHRUmaren(5)).ToString("###.0") & "%</font></span>/" & NumHRUmaren(5).ToString & "頭</td>" & vbCrLf & _
+             vbTab & "<td><span class=""style7""><font color=""" & color(4) & """>" & (ZennumHRUmaren(4) / NumHRUmaren(4)).ToString("###.0") & "%</font></span>/" & NumHRUmaren(4).ToString & "頭</td>" & vbCrLf & _
+             vbTab & "<td><span class=""style7""><font color=""" & color(3) & """>" & (ZennumHRUmaren(3) / NumHRUmaren(3)).ToString("###.0") & "%</font></span>/" & NumHRUmaren(3).ToString & "頭</td>" & vbCrLf & _
+             vbTab & "<td><span class=""style7""><font color=""" & color(2) & """>" & (ZennumHRUmaren(2) / NumHRUmaren(2)).ToString("###.0") & "%</font></span>/" & NumHRUmaren(2).ToString & "頭</td>" & vbCrLf & _
+             vbTab & "<td><span class=""style7""><font color=""" & color(1) & """>" & (ZennumHRUmaren(1) / NumHRUmaren(1)).ToString("###.0") & "%</font></span>/" & NumHRUmaren(1).ToString & "頭</td>" & vbCrLf & _
              vbTab & "<td width=""65"">" & NumHRUmaren(0).ToString & "頭</td>" & vbCrLf & vbTab & "</tr>"
 
             For writer = 1 To 5
                 color(writer) = "#000000"
-                If CDbl(ZennumHRWide(writer)) / NumHRWide(writer) > 100 Then
+                If ZennumHRWide(writer) / NumHRWide(writer) > 100 Then
                     color(writer) = "#0000FF"
                 End If
-                If CDbl(ZennumHRWide(writer)) / NumHRWide(writer) < 65 Then
+                If ZennumHRWide(writer) / NumHRWide(writer) < 65 Then
                     color(writer) = "#FF0000"
                 End If
             Next
             resulthtml = resulthtml & vbTab & "<tr>" & vbCrLf & vbTab & "<td bordercolor=""#99FF33"" bgcolor=""#FFFF99"">1/5,6</td>" & vbCrLf & _
-             vbTab & "<td><span class=""style7""><font color=""" & color(5) & """>" & (CDbl(ZennumHRWide(5)) / NumHRWide(5)).ToString("###.0") & "%</font></span>/" & NumHRWide(5).ToString & "頭</td>" & vbCrLf & _
-             vbTab & "<td><span class=""style7""><font color=""" & color(4) & """>" & (CDbl(ZennumHRWide(4)) / NumHRWide(4)).ToString("###.0") & "%</font></span>/" & NumHRWide(4).ToString & "頭</td>" & vbCrLf & _
-             vbTab & "<td><span class=""style7""><font color=""" & color(3) & """>" & (CDbl(ZennumHRWide(3)) / NumHRWide(3)).ToString("###.0") & "%</font></span>/" & NumHRWide(3).ToString & "頭</td>" & vbCrLf & _
-             vbTab & "<td><span class=""style7""><font color=""" & color(2) & """>" & (CDbl(ZennumHRWide(2)) / NumHRWide(2)).ToString("###.0") & "%</font></span>/" & NumHRWide(2).ToString & "頭</td>" & vbCrLf & _
-             vbTab & "<td><span class=""style7""><font color=""" & color(1) & """>" & (CDbl(ZennumHRWide(1)) / NumHRWide(1)).ToString("###.0") & "%</font></span>/" & NumHRWide(1).ToString & "頭</td>" & vbCrLf & _
+             vbTab & "<td><span class=""style7""><font color=""" & color(5) & """>" & (ZennumHRWide(5) / NumHRWide(5)).ToString("###.0") & "%</font></span>/" & NumHRWide(5).ToString & "頭</td>" & vbCrLf & _
+             vbTab & "<td><span class=""style7""><font color=""" & color(4) & """>" & (ZennumHRWide(4) / NumHRWide(4)).ToString("###.0") & "%</font></span>/" & NumHRWide(4).ToString & "頭</td>" & vbCrLf & _
+             vbTab & "<td><span class=""style7""><font color=""" & color(3) & """>" & (ZennumHRWide(3) / NumHRWide(3)).ToString("###.0") & "%</font></span>/" & NumHRWide(3).ToString & "頭</td>" & vbCrLf & _
+             vbTab & "<td><span class=""style7""><font color=""" & color(2) & """>" & (ZennumHRWide(2) / NumHRWide(2)).ToString("###.0") & "%</font></span>/" & NumHRWide(2).ToString & "頭</td>" & vbCrLf & _
+             vbTab & "<td><span class=""style7""><font color=""" & color(1) & """>" & (ZennumHRWide(1) / NumHRWide(1)).ToString("###.0") & "%</font></span>/" & NumHRWide(1).ToString & "頭</td>" & vbCrLf & _
              vbTab & "<td width=""65"">" & NumHRWide(0).ToString & "頭</td>" & vbCrLf & vbTab & "</tr>"
 
             For writer = 1 To 5
                 color(writer) = "#000000"
-                If CDbl(ZennumHRUmatan(writer)) / NumHRUmatan(writer) > 100 Then
+                If ZennumHRUmatan(writer) / NumHRUmatan(writer) > 100 Then
                     color(writer) = "#0000FF"
                 End If
-                If CDbl(ZennumHRUmatan(writer)) / NumHRUmatan(writer) < 65 Then
+                If ZennumHRUmatan(writer) / NumHRUmatan(writer) < 65 Then
                     color(writer) = "#FF0000"
                 End If
             Next
             resulthtml = resulthtml & vbTab & "<tr>" & vbCrLf & vbTab & "<td bordercolor=""#99FF33"" bgcolor=""#FFFF99"">1/5,6</td>" & vbCrLf & _
-             vbTab & "<td><span class=""style7""><font color=""" & color(5) & """>" & (CDbl(ZennumHRUmatan(5)) / NumHRUmatan(5)).ToString("###.0") & "%</font></span>/" & NumHRUmatan(5).ToString & "頭</td>" & vbCrLf & _
-             vbTab & "<td><span class=""style7""><font color=""" & color(4) & """>" & (CDbl(ZennumHRUmatan(4)) / NumHRUmatan(4)).ToString("###.0") & "%</font></span>/" & NumHRUmatan(4).ToString & "頭</td>" & vbCrLf & _
-             vbTab & "<td><span class=""style7""><font color=""" & color(3) & """>" & (CDbl(ZennumHRUmatan(3)) / NumHRUmatan(3)).ToString("###.0") & "%</font></span>/" & NumHRUmatan(3).ToString & "頭</td>" & vbCrLf & _
-             vbTab & "<td><span class=""style7""><font color=""" & color(2) & """>" & (CDbl(ZennumHRUmatan(2)) / NumHRUmatan(2)).ToString("###.0") & "%</font></span>/" & NumHRUmatan(2).ToString & "頭</td>" & vbCrLf & _
-             vbTab & "<td><span class=""style7""><font color=""" & color(1) & """>" & (CDbl(ZennumHRUmatan(1)) / NumHRUmatan(1)).ToString("###.0") & "%</font></span>/" & NumHRUmatan(1).ToString & "頭</td>" & vbCrLf & _
+             vbTab & "<td><span class=""style7""><font color=""" & color(5) & """>" & (ZennumHRUmatan(5) / NumHRUmatan(5)).ToString("###.0") & "%</font></span>/" & NumHRUmatan(5).ToString & "頭</td>" & vbCrLf & _
+             vbTab & "<td><span class=""style7""><font color=""" & color(4) & """>" & (ZennumHRUmatan(4) / NumHRUmatan(4)).ToString("###.0") & "%</font></span>/" & NumHRUmatan(4).ToString & "頭</td>" & vbCrLf & _
+             vbTab & "<td><span class=""style7""><font color=""" & color(3) & """>" & (ZennumHRUmatan(3) / NumHRUmatan(3)).ToString("###.0") & "%</font></span>/" & NumHRUmatan(3).ToString & "頭</td>" & vbCrLf & _
+             vbTab & "<td><span class=""style7""><font color=""" & color(2) & """>" & (ZennumHRUmatan(2) / NumHRUmatan(2)).ToString("###.0") & "%</font></span>/" & NumHRUmatan(2).ToString & "頭</td>" & vbCrLf & _
+             vbTab & "<td><span class=""style7""><font color=""" & color(1) & """>" & (ZennumHRUmatan(1) / NumHRUmatan(1)).ToString("###.0") & "%</font></span>/" & NumHRUmatan(1).ToString & "頭</td>" & vbCrLf & _
              vbTab & "<td width=""65"">" & NumHRUmatan(0).ToString & "頭</td>" & vbCrLf & vbTab & "</tr>"
 
             For writer = 1 To 5
                 color(writer) = "#000000"
-                If CDbl(ZennumHRSanrenpuku(writer)) / NumHRSanrenpuku(writer) > 100 Then
+                If ZennumHRSanrenpuku(writer) / NumHRSanrenpuku(writer) > 100 Then
                     color(writer) = "#0000FF"
                 End If
-                If CDbl(ZennumHRSanrenpuku(writer)) / NumHRSanrenpuku(writer) < 65 Then
+                If ZennumHRSanrenpuku(writer) / NumHRSanrenpuku(writer) < 65 Then
                     color(writer) = "#FF0000"
                 End If
             Next
             resulthtml = resulthtml & vbTab & "<tr>" & vbCrLf & vbTab & "<td bordercolor=""#99FF33"" bgcolor=""#FFFF99"">1/5,6</td>" & vbCrLf & _
-             vbTab & "<td><span class=""style7""><font color=""" & color(5) & """>" & (CDbl(ZennumHRSanrenpuku(5)) / NumHRSanrenpuku(5)).ToString("###.0") & "%</font></span>/" & NumHRSanrenpuku(5).ToString & "頭</td>" & vbCrLf & _
-             vbTab & "<td><span class=""style7""><font color=""" & color(4) & """>" & (CDbl(ZennumHRSanrenpuku(4)) / NumHRSanrenpuku(4)).ToString("###.0") & "%</font></span>/" & NumHRSanrenpuku(4).ToString & "頭</td>" & vbCrLf & _
-             vbTab & "<td><span class=""style7""><font color=""" & color(3) & """>" & (CDbl(ZennumHRSanrenpuku(3)) / NumHRSanrenpuku(3)).ToString("###.0") & "%</font></span>/" & NumHRSanrenpuku(3).ToString & "頭</td>" & vbCrLf & _
-             vbTab & "<td><span class=""style7""><font color=""" & color(2) & """>" & (CDbl(ZennumHRSanrenpuku(2)) / NumHRSanrenpuku(2)).ToString("###.0") & "%</font></span>/" & NumHRSanrenpuku(2).ToString & "頭</td>" & vbCrLf & _
-             vbTab & "<td><span class=""style7""><font color=""" & color(1) & """>" & (CDbl(ZennumHRSanrenpuku(1)) / NumHRSanrenpuku(1)).ToString("###.0") & "%</font></span>/" & NumHRSanrenpuku(1).ToString & "頭</td>" & vbCrLf & _
+             vbTab & "<td><span class=""style7""><font color=""" & color(5) & """>" & (ZennumHRSanrenpuku(5) / NumHRSanrenpuku(5)).ToString("###.0") & "%</font></span>/" & NumHRSanrenpuku(5).ToString & "頭</td>" & vbCrLf & _
+             vbTab & "<td><span class=""style7""><font color=""" & color(4) & """>" & (ZennumHRSanrenpuku(4) / NumHRSanrenpuku(4)).ToString("###.0") & "%</font></span>/" & NumHRSanrenpuku(4).ToString & "頭</td>" & vbCrLf & _
+             vbTab & "<td><span class=""style7""><font color=""" & color(3) & """>" & (ZennumHRSanrenpuku(3) / NumHRSanrenpuku(3)).ToString("###.0") & "%</font></span>/" & NumHRSanrenpuku(3).ToString & "頭</td>" & vbCrLf & _
+             vbTab & "<td><span class=""style7""><font color=""" & color(2) & """>" & (ZennumHRSanrenpuku(2) / NumHRSanrenpuku(2)).ToString("###.0") & "%</font></span>/" & NumHRSanrenpuku(2).ToString & "頭</td>" & vbCrLf & _
+             vbTab & "<td><span class=""style7""><font color=""" & color(1) & """>" & (ZennumHRSanrenpuku(1) / NumHRSanrenpuku(1)).ToString("###.0") & "%</font></span>/" & NumHRSanrenpuku(1).ToString & "頭</td>" & vbCrLf & _
              vbTab & "<td width=""65"">" & NumHRSanrenpuku(0).ToString & "頭</td>" & vbCrLf & vbTab & "</tr>"
 
             For writer = 1 To 5
                 color(writer) = "#000000"
-                If CDbl(ZennumHRSanrentan(writer)) / NumHRSanrentan(writer) > 100 Then
+                If ZennumHRSanrentan(writer) / NumHRSanrentan(writer) > 100 Then
                     color(writer) = "#0000FF"
                 End If
-                If CDbl(ZennumHRSanrentan(writer)) / NumHRSanrentan(writer) < 65 Then
+                If ZennumHRSanrentan(writer) / NumHRSanrentan(writer) < 65 Then
                     color(writer) = "#FF0000"
                 End If
             Next
             resulthtml = resulthtml & vbTab & "<tr>" & vbCrLf & vbTab & "<td bordercolor=""#99FF33"" bgcolor=""#FFFF99"">1/5,6</td>" & vbCrLf & _
-             vbTab & "<td><span class=""style7""><font color=""" & color(5) & """>" & (CDbl(ZennumHRSanrentan(5)) / NumHRSanrentan(5)).ToString("###.0") & "%</font></span>/" & NumHRSanrentan(5).ToString & "頭</td>" & vbCrLf & _
-             vbTab & "<td><span class=""style7""><font color=""" & color(4) & """>" & (CDbl(ZennumHRSanrentan(4)) / NumHRSanrentan(4)).ToString("###.0") & "%</font></span>/" & NumHRSanrentan(4).ToString & "頭</td>" & vbCrLf & _
-             vbTab & "<td><span class=""style7""><font color=""" & color(3) & """>" & (CDbl(ZennumHRSanrentan(3)) / NumHRSanrentan(3)).ToString("###.0") & "%</font></span>/" & NumHRSanrentan(3).ToString & "頭</td>" & vbCrLf & _
-             vbTab & "<td><span class=""style7""><font color=""" & color(2) & """>" & (CDbl(ZennumHRSanrentan(2)) / NumHRSanrentan(2)).ToString("###.0") & "%</font></span>/" & NumHRSanrentan(2).ToString & "頭</td>" & vbCrLf & _
-             vbTab & "<td><span class=""style7""><font color=""" & color(1) & """>" & (CDbl(ZennumHRSanrentan(1)) / NumHRSanrentan(1)).ToString("###.0") & "%</font></span>/" & NumHRSanrentan(1).ToString & "頭</td>" & vbCrLf & _
+             vbTab & "<td><span class=""style7""><font color=""" & color(5) & """>" & (ZennumHRSanrentan(5) / NumHRSanrentan(5)).ToString("###.0") & "%</font></span>/" & NumHRSanrentan(5).ToString & "頭</td>" & vbCrLf & _
+             vbTab & "<td><span class=""style7""><font color=""" & color(4) & """>" & (ZennumHRSanrentan(4) / NumHRSanrentan(4)).ToString("###.0") & "%</font></span>/" & NumHRSanrentan(4).ToString & "頭</td>" & vbCrLf & _
+             vbTab & "<td><span class=""style7""><font color=""" & color(3) & """>" & (ZennumHRSanrentan(3) / NumHRSanrentan(3)).ToString("###.0") & "%</font></span>/" & NumHRSanrentan(3).ToString & "頭</td>" & vbCrLf & _
+             vbTab & "<td><span class=""style7""><font color=""" & color(2) & """>" & (ZennumHRSanrentan(2) / NumHRSanrentan(2)).ToString("###.0") & "%</font></span>/" & NumHRSanrentan(2).ToString & "頭</td>" & vbCrLf & _
+             vbTab & "<td><span class=""style7""><font color=""" & color(1) & """>" & (ZennumHRSanrentan(1) / NumHRSanrentan(1)).ToString("###.0") & "%</font></span>/" & NumHRSanrentan(1).ToString & "頭</td>" & vbCrLf & _
              vbTab & "<td width=""65"">" & NumHRSanrentan(0).ToString & "頭</td>" & vbCrLf & vbTab & "</tr>"
 
             ' The table is placed on the clipboard as plain text containing markup. The True

@@ -32,12 +32,12 @@ Partial Public Class frmMain
 			System.Windows.Forms.Application.DoEvents()
 
 			'データが設定されるバッファと保存ファイル名領域を初期化(必ず初期化すること)
-			strBuff = New String(Chr(0), 110000)
+			strBuff = New String(Chr(0), lBuffSize)
 
 			strFileName = New String(Chr(0), lNameSize)
 			
 			' JVRead実施
-			retcode = AxJVLink1.JVRead(strBuff, (110000), strFileName)
+			retcode = AxJVLink1.JVRead(strBuff, lBuffSize, strFileName)
 			
 			' 0 ends the data, -1 and -3 go round the loop again, and a positive value is the
 			' length of a record just read.
@@ -160,12 +160,12 @@ Partial Public Class frmMain
 			System.Windows.Forms.Application.DoEvents()
 
 			'データが設定されるバッファと保存ファイル名領域を初期化(必ず初期化すること)
-			strBuff = New String(Chr(0), 110000)
+			strBuff = New String(Chr(0), lBuffSize)
 
 			strFileName = New String(Chr(0), lNameSize)
 			
 			' JVRead実施
-			retcode = AxJVLink1.JVRead(strBuff, (110000), strFileName)
+			retcode = AxJVLink1.JVRead(strBuff, lBuffSize, strFileName)
 			
 			Select Case retcode
 				Case 0
@@ -362,12 +362,12 @@ Partial Public Class frmMain
 			System.Windows.Forms.Application.DoEvents()
 
 			'データが設定されるバッファと保存ファイル名領域を初期化(必ず初期化すること)
-			strBuff = New String(Chr(0), 110000)
+			strBuff = New String(Chr(0), lBuffSize)
 
 			strFileName = New String(Chr(0), lNameSize)
 			
 			'JVReadを実施
-			retcode = AxJVLink1.JVRead(strBuff, (110000), strFileName)
+			retcode = AxJVLink1.JVRead(strBuff, lBuffSize, strFileName)
 			
 			Select Case retcode
 				Case 0
@@ -439,12 +439,12 @@ Partial Public Class frmMain
 			System.Windows.Forms.Application.DoEvents()
 
 			'データが設定されるバッファと保存ファイル名領域を初期化(必ず初期化すること)
-			strBuff = New String(Chr(0), 110000)
+			strBuff = New String(Chr(0), lBuffSize)
 
 			strFileName = New String(Chr(0), lNameSize)
 			
 			'JVReadを実施
-			retcode = AxJVLink1.JVRead(strBuff, (110000), strFileName)
+			retcode = AxJVLink1.JVRead(strBuff, lBuffSize, strFileName)
 			
 			Select Case retcode
 				Case 0
@@ -503,7 +503,7 @@ Partial Public Class frmMain
 		For u = 1 To 4000  '正規分布と母関数の設定
 			' The grid runs x = -10 + u / 100, from -9.99 to 30 in steps of 0.01, so u = 1000 is x
 			' = 0, where the density is about 0.3989.
-			pdf(u) = CSng(1 / (2 * pi) ^ 0.5 * 2.71828 ^ (-(-10 + u / invstep) ^ 2 / 2))
+			pdf(u) = 1 / (2 * pi) ^ 0.5 * 2.71828 ^ (-(-10 + u / invstep) ^ 2 / 2)
 			cdf(u) = cdf(u - 1) + (pdf(u) + pdf(u - 1)) / 2 * 1 / invstep
 			' pdf(u - 1) is scaled to a mass per 0.01 cell only after the trapezoid step above has
 			' used it. Moving this line first would shrink cdf a hundredfold.
@@ -615,11 +615,11 @@ Partial Public Class frmMain
 			System.Windows.Forms.Application.DoEvents()
 
 			'データが設定されるバッファと保存ファイル名領域を初期化(必ず初期化すること)
-			strBuff = New String(Chr(0), 110000)
+			strBuff = New String(Chr(0), lBuffSize)
 
 			strFileName = New String(Chr(0), lNameSize)
 			' JVRead実施
-			retcode = AxJVLink1.JVRead(strBuff, (110000), strFileName)
+			retcode = AxJVLink1.JVRead(strBuff, lBuffSize, strFileName)
 			
 			Select Case retcode
 				Case 0
@@ -648,7 +648,7 @@ Partial Public Class frmMain
 								HRfukupaybuff(HRFukuUmabanbuff(i + 1)) = CStr(Val(JV_HR_PAY.PayFukusyo(i).Pay))
 								' A combination such as 305 splits into horses 3 and 5 with \ 100
 								' and the remainder.
-								HRwidepaybuff(HRWideUmabanbuff(i + 1) \ 100, CInt(HRWideUmabanbuff(i + 1) - (HRWideUmabanbuff(i + 1) \ 100) * 100)) = CStr(Val(JV_HR_PAY.PayWide(i).Pay))
+								HRwidepaybuff(HRWideUmabanbuff(i + 1) \ 100, HRWideUmabanbuff(i + 1) - (HRWideUmabanbuff(i + 1) \ 100) * 100) = CStr(Val(JV_HR_PAY.PayWide(i).Pay))
 							Next 
 							
 							For i = 0 To 2
@@ -666,10 +666,10 @@ Partial Public Class frmMain
 								'複数頭で的中する場合には、JVOpenの様にstrRacekey(i)という要素番号を持つ一次元配列で表現出来るが、く
 								'同じマスに2つ以上格納しようとすると上書きされるため、HRwakurenpaybuff() As String = {"0", "0", "1380", "2110", "0", "0", "0", "0", "0"} '枠連という表し方が最も効率的である。
 								'全通り表現する馬連とワイドの場合と異なり、番号が0～8といった形で離散的かつ、表示形式を統一させる必要があるためCstr()使用
-								HRwakurenpaybuff(HRWakurenUmabanbuff(i + 1) \ 10, CInt(HRWakurenUmabanbuff(i + 1) - (HRWakurenUmabanbuff(i + 1) \ 10) * 10)) = CStr(Val(JV_HR_PAY.PayWakuren(i).Pay)) '枠連
+								HRwakurenpaybuff(HRWakurenUmabanbuff(i + 1) \ 10, HRWakurenUmabanbuff(i + 1) - (HRWakurenUmabanbuff(i + 1) \ 10) * 10) = CStr(Val(JV_HR_PAY.PayWakuren(i).Pay)) '枠連
 								
-								HRumarenpaybuff(HRUmarenUmabanbuff(i + 1) \ 100, CInt(HRUmarenUmabanbuff(i + 1) - (HRUmarenUmabanbuff(i + 1) \ 100) * 100)) = CStr(Val(JV_HR_PAY.PayUmaren(i).Pay)) '馬連
-								HRumatanpaybuff(HRUmatanUmabanbuff(i + 1) \ 100, CInt(HRUmatanUmabanbuff(i + 1) - (HRUmatanUmabanbuff(i + 1) \ 100) * 100)) = CStr(Val(JV_HR_PAY.PayUmatan(i).Pay)) '馬単
+								HRumarenpaybuff(HRUmarenUmabanbuff(i + 1) \ 100, HRUmarenUmabanbuff(i + 1) - (HRUmarenUmabanbuff(i + 1) \ 100) * 100) = CStr(Val(JV_HR_PAY.PayUmaren(i).Pay)) '馬連
+								HRumatanpaybuff(HRUmatanUmabanbuff(i + 1) \ 100, HRUmatanUmabanbuff(i + 1) - (HRUmatanUmabanbuff(i + 1) \ 100) * 100) = CStr(Val(JV_HR_PAY.PayUmatan(i).Pay)) '馬単
 								
 								' Six-digit combinations split two digits at a time: 30512 goes to
 								' (3,5,12).

@@ -118,7 +118,7 @@ Partial Public Class frmMain
             'データ検索（すべてのレースの出馬表を取得）
             strDataSpec = "RACE"
             strFromTime = "00000000000000"
-            lOption = "2"
+            lOption = 2
             result = AxJVLink1.JVOpen(strDataSpec, strFromTime, lOption, lReadCount, lDownloadCount, strLastFile)
 
             If result <> 0 Then
@@ -136,11 +136,11 @@ Partial Public Class frmMain
                         ' DoEvents lets the download timer and the window keep running during a
                         ' long read.
                         Application.DoEvents()
-                        ' The buffer is rebuilt on each pass at the same 110000 size that is
+                        ' The buffer is rebuilt on each pass at the same lBuffSize that is
                         ' passed to JVRead.
-                        strBuff = New String(vbNullChar, 110000)
+                        strBuff = New String(vbNullChar, lBuffSize)
                         strFileName = New String(vbNullChar, lNameSize)
-                        result = Me.AxJVLink1.JVRead(strBuff, 110000, strFileName)
+                        result = Me.AxJVLink1.JVRead(strBuff, lBuffSize, strFileName)
 
                         ' A zero result ends the read, and every other negative code stops it with
                         ' a message. -1 and -3 just loop to the next call.
