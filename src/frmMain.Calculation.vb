@@ -104,23 +104,19 @@ Partial Public Class frmMain
         Dim W As Integer
         Dim Y As Integer
         Dim Z As Integer
-        Dim theta() As Single = New Single(29) {}
         Dim zeta() As Single = New Single(29) {}
         Dim estim() As Single = New Single(29) {}
         Dim error2 As Single = 0
-        Dim error1 As Single = 0
         Dim aa As Single
         Dim V1 As Integer
         Dim V2 As Integer
         Dim V3 As Integer
         Dim V4 As Integer
-        Dim gp() As Single = New Single(29) {}
         Dim h(,) As Single = New Single(29, 29) {}
         Dim tilde() As Single = New Single(2000) {}
         Dim h2(,) As Single = New Single(29, 29) {}
         Dim fishing(,) As Single = New Single(29, 29) {}
         Dim inverse(,) As Single = New Single(29, 29) {}
-        Dim frac(,,) As Single = New Single(29, 29, 29) {}
         Dim num As Integer = 100
         V1 = -10 & V2 = 10
         V3 = -5 & V4 = 5
@@ -473,7 +469,6 @@ Partial Public Class frmMain
         Dim P As Integer
         Dim Q As Integer
         Dim sortbuff As Single() = New Single(28) {}
-        Dim sortbuff2 As Single() = New Single(28) {}
         For P = 1 To Hnum
             numarray(P) = 1
             For Q = 1 To Hnum

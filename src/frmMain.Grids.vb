@@ -703,7 +703,6 @@ Partial Public Class frmMain
     Public Sub stripShukei_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles stripShukei.Click
         Dim intRacecount As Integer
         btnGetRace.Enabled = False
-        Dim frmShukei As New ShukeiProgress
         intRacecount = lstRace.Items.Count
         If SaveFileDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
             ofilename = SaveFileDialog1.FileName

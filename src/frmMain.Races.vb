@@ -50,7 +50,6 @@ Partial Public Class frmMain
     Dim strBamei(2000) As String
 
     Private Sub frmMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim invstep2 As Integer
         Dim invstep0 As Integer
         Dim invstep1 As Integer = invstep
         Dim i As Integer
@@ -58,7 +57,6 @@ Partial Public Class frmMain
         Dim strString As String
 
         Dim ynum As Integer = (-10 & invstep0 = 10)
-        Dim mnum As Integer = (-5 & invstep2 = 5)
 
         pdf(0) = 0
         cdf(0) = 0
@@ -279,12 +277,10 @@ Partial Public Class frmMain
         Dim invstep1 As Single
         Dim TanUmaban As Integer
         Dim nsort(28) As Integer
-        Dim raceT(28) As String
         Dim dup(28) As Single
         Dim dupF(28) As Single
         Dim dupUm(28) As Single
         Dim dupWK(28) As Single
-        Dim clcTanshop1(28) As Single
         Dim list(28) As Integer
         Dim maxProb(9) As Integer
         Dim ocp1(28) As Single 'Shopの数値

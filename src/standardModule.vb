@@ -22,7 +22,7 @@ Module standardModule
     ''' </summary>
     Public Function module_calcSijirituTan(ByVal odsTanbuff() As Single, ByVal sijiritubuff() As Single)
         Dim i As Integer
-        Dim k, A, G, S As Single
+        Dim G As Single
         G = 0
         For i = 1 To HorseCount
             ' Turns win odds into an unscaled support share, and the G loop then scales the shares
@@ -38,7 +38,7 @@ Module standardModule
     End Function
     Public Function module_calcSijirituTanFine(ByVal odsTanbuff() As Single, ByVal odsTanbuffXmin() As Single, ByVal sijiritubuff() As Single)
         Dim i As Integer
-        Dim k, A, G, S, c As Single
+        Dim G, c As Single
         G = 0
         c = 0.4
         For i = 1 To HorseCount
@@ -54,7 +54,7 @@ Module standardModule
         module_calcSijirituTanFine = sijiritubuff
     End Function
     Public Function module_calcSijirituFuku(ByRef N As Integer, ByRef odsFukuhighbuff() As Single)
-        Dim nor, G, SS As Single
+        Dim G As Single
         Dim i As Integer
         Dim C(29) As Single
         Dim B(3) As Single
@@ -77,7 +77,6 @@ Module standardModule
     End Function
     Public Function module_calcSijirituUmatan(ByVal odsUmatanbuff(,) As Single, ByVal sijirituUmatanbuff() As Single)
         Dim i, j As Integer
-        Dim c, a As Single
         ' For each first horse j, sums the support over every other second horse. The result is
         ' not scaled to sum to 1.
         For j = 1 To HorseCount
@@ -102,7 +101,6 @@ Module standardModule
     End Function
     Public Function module_calcSijirituSanrentan(ByVal odsSanrentanbuff(,,) As Single, ByVal sijirituSanrentanbuff() As Single)
         Dim i, j, k As Integer
-        Dim c As Single
         For i = 1 To HorseCount
             sijirituSanrentanbuff(i) = 0
             For j = 1 To HorseCount
@@ -162,7 +160,7 @@ Module standardModule
     End Function
     Public Function module_clcTanshopOld(ByVal odsTansum As Single, ByVal clcTanshop1() As Single, ByVal clcTanshop2() As Single)
         Dim i As Integer
-        Dim rOK, SUM As Single
+        Dim rOK As Single
         Dim tanshop(28) As Single
         rOK = 0.65
         ' A zero win odds total drops clcTanshop1 and uses clcTanshop2 alone.
@@ -182,9 +180,6 @@ Module standardModule
         '簡易計算部分
         Dim i, j, k As Integer
         Dim SUMtan, rosix, rosiy As Single '確率の合計と偏り
-        Dim tanTop, fukuTop, sanTop As Single '単勝の１位のオッズと、複勝の１位のオッズ
-        Dim sanAvr As Single '３連単の平均
-        Dim tanXmin, wakuXmin, fukuXmin, sanXmin As Single
         Dim U1, U2 As Single
         rosix = 0.76 : rosiy = 0.62
         SUMtan = 0
@@ -246,9 +241,9 @@ Module standardModule
     Public Function module_simplecalcWakuren(ByRef Hnum As Integer, ByRef torikesitosu As Integer, ByRef torikesiflag() As Integer, _
                                              ByRef winp() As Single, ByRef clcWakurenp(,) As Single)
         Dim i, j As Integer
-        Dim Ksum, rosiy, Wakurenbias, WakurenSubToal As Single
+        Dim rosiy, Wakurenbias, WakurenSubToal As Single
         Dim w(20) As Object
-        Dim Uma1(19), Uma2(19) As Integer
+        Dim Uma1(19) As Integer
         Dim zenhan(29) As Integer
         ' Hnum is ByRef, so it is raised here and lowered again near the end. After return the
         ' caller sees its own value.
@@ -300,11 +295,8 @@ Module standardModule
         Dim i, j As Integer
         Dim SUMtan, rosix, rosiy As Single '確率の合計と偏り
         SUMtan = 0 : rosix = 0.76 : rosiy = 0.62
-        Dim tanTop, wideTop As Single '単勝の１位のオッズと、３連単の１位のオッズ
         Dim W1(19), W2(19) As Integer
-        Dim UmarenAvr, UmarenSubToal As Single '連勝の平均
         Dim U1, U2 As Single
-        Dim seikyuup(,) As Single
         U1 = 0 : U2 = 0
 
         For i = 1 To Hnum
@@ -326,7 +318,7 @@ Module standardModule
     End Function
     Public Function module_simplecalcWide(ByRef Hnum As Integer, ByRef clcSanrentanp(,,) As Single, ByRef clcWidep(,) As Single)
         Dim i, j, l As Integer
-        Dim SUMtan, rosix As Single '確率の合計と偏り
+        Dim SUMtan As Single '確率の合計と偏り
         SUMtan = 0
         'clcWideの確率計算
         For i = 1 To Hnum
@@ -367,7 +359,7 @@ Module standardModule
     End Function
     Public Function module_simplecalcSanrenpuku(ByRef Hnum As Integer, ByRef clcSanrentanp(,,) As Single, ByRef clcSanrenpukup(,,) As Single)
         Dim i, j, k As Integer
-        Dim SUMtan, rosix As Single
+        Dim SUMtan As Single
         SUMtan = 0
         For i = 1 To Hnum
             For j = (i + 1) To Hnum
@@ -409,8 +401,6 @@ Module standardModule
     ''' </summary>
     Public Function module_clcExpectationFukuFine(ByRef N As Integer, ByRef Fukusiji() As Single, ByRef fracFukushop(,,) As Single, ByRef clcExpectation() As Single)
         Dim i, j, k As Integer
-        Dim fracFukusiji(29), fracFukushopkakuritu(29, 29), avrfrac As Single
-        Dim oDS(29, 29) As Single
         Dim hoseisuu(29, 29, 29) As Single
         Dim hoseiSUM, fracSUM As Single
         hoseiSUM = 0 : fracSUM = 0
@@ -523,12 +513,10 @@ Module standardModule
     End Function
     Public Function module_clcExpectationFukuImprove(ByVal clcTanshop1() As Single, ByVal clcTanshop2() As Single, ByVal clcTanshop4() As Single, ByVal odsTanbuff() As Single, ByVal clcFukushop() As Single, ByVal clcExpectationFuku() As Single)
         Dim i As Integer, SUM, Fuku0 As Single
-        Dim ZmA(18) As Single
         SUM = 0 : Fuku0 = 0.788
 
         ' Works on fixed slots 1 to 18 whatever HorseCount is, so every array here needs index 18.
         For i = 1 To 18
-            ZmA(i) = clcExpectationFuku(i)
             ' Above odds 20 the value is divided by the natural log of odds / 7.3576. That divisor
             ' is about 1 at odds 20 and about 2.6 at odds 100, so the damping grows smoothly from
             ' the threshold.
@@ -579,13 +567,11 @@ Module standardModule
     End Function
     Public Function module_clcExpectation_2A_Improve(ByVal intHnum As Integer, ByVal clcTanshop1() As Single, ByVal clcTanshop2() As Single, ByVal clcTanshop4() As Single, ByVal odsbuff(,) As Single, ByVal clcExpectation(,) As Single)
         Dim i, j, N As Integer
-        Dim ZmA(19, 19) As Single
 
         ' The grid is capped at 8, matching the gate count.
         If intHnum < 8 Then N = intHnum Else N = 8
         For i = 1 To N
             For j = 1 To N
-                ZmA(i, j) = clcExpectation(i, j)
                 If odsbuff(i, j) > 20 Then clcExpectation(i, j) = clcExpectation(i, j) / Math.Log(odsbuff(i, j) / 7.357593772532631)
             Next j
         Next i
@@ -598,13 +584,11 @@ Module standardModule
         module_clcExpectation_2A_Improve = clcExpectation
     End Function
     Public Function module_clcExpectation_2B_Improve(ByVal clcTanshop1() As Single, ByVal clcTanshop2() As Single, ByVal clcTanshop4() As Single, ByVal odsbuff(,) As Single, ByVal clcExpectation(,) As Single)
-        Dim i, j, N As Integer
-        Dim ZmA(19, 19) As Single
+        Dim i, j As Integer
         For i = 1 To 18
             For j = 1 To 18
                 ' Entries within 0.00001 of zero are skipped.
                 If clcExpectation(i, j) ^ 2 > 0.0000000001 Then
-                    ZmA(i, j) = clcExpectation(i, j)
                     If odsbuff(i, j) > 20 Then clcExpectation(i, j) = clcExpectation(i, j) / Math.Log(odsbuff(i, j) / 7.357593772532631)
                 End If
             Next j
@@ -630,12 +614,10 @@ Module standardModule
 
     End Function
     Public Function module_clcExpectation_3_Improve(ByVal clcTanshop1() As Single, ByVal clcTanshop2() As Single, ByVal clcTanshop4() As Single, ByVal odsbuff(,,) As Single, ByVal clcExpectation(,,) As Single)
-        Dim i, j, k, N As Integer
-        Dim ZmA(19, 19, 19) As Single
+        Dim i, j, k As Integer
         For i = 1 To 18
             For j = 1 To 18
                 For k = 1 To 18
-                    ZmA(i, j, k) = clcExpectation(i, j, k)
                     If odsbuff(i, j, k) > 20 Then clcExpectation(i, j, k) = clcExpectation(i, j, k) / Math.Log(odsbuff(i, j, k) / 7.357593772532631)
                 Next k
             Next j
@@ -662,8 +644,8 @@ Module standardModule
                                           ByVal odsUmarenbuff(,) As Single, ByVal odsWidehighbuff(,) As Single, ByVal odsWidelowbuff(,) As Single, _
                                           ByVal odsUmatanbuff(,) As Single, ByVal odsSanrenpukubuff(,,) As Single, ByVal odsSanrentanbuff(,,) As Single, _
                                           ByRef DMbuff() As Single)
-        Dim i, j, k, doruKei, wakuKei As Integer '取り消し馬のずれインデックス数
-        Dim Zenhan(29), Kouhan(29), WakuZenhan(9), WakuKouhan(9) As Integer
+        Dim i, j, k As Integer
+        Dim Kouhan(29) As Integer '取り消し馬のずれインデックス数
 
         '取り消された馬をシフトする
         '単勝の和
@@ -725,7 +707,7 @@ Module standardModule
                                          ByRef clcExpectationWide(,) As Single, ByRef clcExpectationUmatan(,) As Single, ByRef clcExpectationSanrenpuku(,,) As Single, _
                                          ByRef clcExpectationSanrentan(,,) As Single)
         Dim i, j, k As Integer
-        Dim doruKei, wakuKei, Zenhan(29), Kouhan(29), WakuZenhan(9), WakuKouhan(9) As Integer
+        Dim Kouhan(29) As Integer
 
         ' HorseCount is restored first so that Kouhan and every loop below cover the full original
         ' field.
