@@ -110,16 +110,16 @@ Public Class AutobetForm
         ' Ends after the last listed race or after Cancel.
         Do Until (raceindex = racecount Or exitflag = 1)
             Dim TargetDateTime As DateTime
-            Dim Mins, Hours, Day, Mons, Yers As Integer
+            Dim Mins, Hours, Day, Months, Years As Integer
             ' lstRace items use fixed columns: 1-4 year, 5-6 month, 7-8 day, 42-43 hour, 45-46
             ' minute. Post time is taken as local time on that date.
-            Yers = Val(Mid(frmMain.lstRace.Items(raceindex), 1, 4))
-            Mons = Val(Mid(frmMain.lstRace.Items(raceindex), 5, 2))
+            Years = Val(Mid(frmMain.lstRace.Items(raceindex), 1, 4))
+            Months = Val(Mid(frmMain.lstRace.Items(raceindex), 5, 2))
             Day = Val(Mid(frmMain.lstRace.Items(raceindex), 7, 2))
             Hours = Val(Mid(frmMain.lstRace.Items(raceindex), 42, 2))
             Mins = Val(Mid(frmMain.lstRace.Items(raceindex), 45, 2))
 
-            TargetDateTime = New DateTime(Yers, Mons, Day, Hours, Mins, 0)
+            TargetDateTime = New DateTime(Years, Months, Day, Hours, Mins, 0)
             ' Negative once post time has passed. The Integer range holds about 24 days of
             ' milliseconds, enough for races on the same day.
             Dim TargetTime As Integer = TargetDateTime.Subtract(DateTime.Now).TotalMilliseconds
@@ -163,12 +163,12 @@ Public Class AutobetForm
     Private Sub Autobet_main(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrAutobet.Tick
 
         Dim clcExpectationsum As Single
-        Dim tohyorikakuokuri As Integer
-        Dim concatodds As Object
-        Dim uchikiribanumacount, uchikiribanuma1 As Integer
+        Dim intWakunum As Integer
+        Dim kaime As Object
+        Dim torikesitosu, wakukesisu As Integer
         Dim filename As String
 
-        Dim clcshoure2(28) As Single
+        Dim clcExpectationFuku(28) As Single
         Dim clcsanrenpuku(19, 19, 19) As Single
         Dim clcsanrentan(19, 19, 19) As Single
         Dim clctan(28) As Single
@@ -176,57 +176,57 @@ Public Class AutobetForm
         Dim clcumatan(28, 28) As Single
         Dim clcwaku(8, 8) As Single
         Dim clcwide(28, 28) As Single
-        Dim shoure2(28) As Single
+        Dim kakurituFuku(28) As Single
         Dim san(28, 28, 28) As Single
-        Dim shoureid2(28, 28, 28) As Single
-        Dim Shoreid(28) As Single
-        Dim tansho1after(28) As Single
-        Dim tansho2after(28) As Single
-        Dim Shore1(28) As Single
-        Dim tansho2afterBlock(28) As Single
-        Dim tansho1afterBlock(28) As Single
+        Dim kakurituSanrentan(28, 28, 28) As Single
+        Dim kakurituTan(28) As Single
+        Dim kakurituByTan(28) As Single
+        Dim kakurituByUmatan(28) As Single
+        Dim clcTanshop3(28) As Single
+        Dim kakurituByMining(28) As Single
+        Dim miningSpeed(28) As Single
         Dim uma(28, 28) As Single
         Dim umatan(28, 28) As Single
         Dim waku(9, 9) As Single
         Dim wide(28, 28) As Single
-        Dim haiti(28) As Single
-        Dim count As Integer
+        Dim miningData(28) As Single
+        Dim errflg As Integer
         Dim i As Integer = 1
         Dim j, k As Integer
-        Dim nowRacenum As Integer
-        Dim nextIndex(29) As Integer
+        Dim kyori As Integer
+        Dim sortIndex(29) As Integer
         Dim odbfuku(28) As Single
         Dim odbfukubefore(28) As Single
-        Dim tansho2(28) As Single
-        Dim tansho2before(28) As Single
-        Dim oddsFlag As Integer = 1
+        Dim odbfukulow(28) As Single
+        Dim odbfukulowbefore(28) As Single
+        Dim odsMesgskip As Integer = 1
         Dim odbsanrenpuku(19, 19, 19) As Single
         Dim odbsanrenpukubefore(19, 19, 19) As Single
         Dim odbsanrentan(19, 19, 19) As Single
         Dim odbsanrentanbefore(19, 19, 19) As Single
-        Dim konrisogaku As Single = 0
-        Dim tansho1(28) As Single
-        Dim tansho1before(28) As Single
-        Dim Expecum As Single = 0
-        Dim Expecumbefore As Single = 0
+        Dim odsSanrentansum As Single = 0
+        Dim odbtan(28) As Single
+        Dim odbtanbefore(28) As Single
+        Dim odsTansum As Single = 0
+        Dim odsTansumbefore As Single = 0
         Dim odbwakuren(28, 28) As Single
         Dim odbumaren(28, 28) As Single
         Dim odbumatan(28, 28) As Single
-        Dim odbwide2(28, 28) As Single
+        Dim odbwidehigh(28, 28) As Single
         Dim odbwide(28, 28) As Single
         Dim odbwakurenbefore(28, 28) As Single
         Dim odbumarenbefore(28, 28) As Single
         Dim odbumatanbefore(28, 28) As Single
-        Dim odbwide2before(28, 28) As Single
+        Dim odbwidehighbefore(28, 28) As Single
         Dim odbwidebefore(28, 28) As Single
-        Dim bunbofuku(28) As Single
-        Dim tanshopro(28) As Single
-        Dim doroppai(28) As Single
-        Dim odddaynext(28) As Single
-        Dim syukeitime(28) As Single
+        Dim sijirituFuku(28) As Single
+        Dim sijirituTan(28) As Single
+        Dim sijirituUmatan(28) As Single
+        Dim souhaSpeed(28) As Single
+        Dim souhaTime(28) As Single
         Dim tohyokaisunow As Integer
-        Dim uchikiribanuma(28) As Integer
-        Dim arraykent(9) As Integer
+        Dim torikesiflag(28) As Integer
+        Dim wakukesiflag(9) As Integer
 
         prgtextAutobet.Text = Mid(frmMain.lstRace.Items(raceindex), 3, 6) + Mid(frmMain.lstRace.Items(raceindex), 10, 2) + Mid(frmMain.lstRace.Items(raceindex), 25, 2) + _
         "Rの解析を開始します" + vbCrLf + prgtextAutobet.Text
@@ -240,11 +240,11 @@ Public Class AutobetForm
         Mid(frmMain.lstRace.Items(raceindex), 10, 2) + _
         Mid(frmMain.lstRace.Items(raceindex), 25, 2) + _
         "R.csv"
-        count = 0
+        errflg = 0
         prgbarShukei.Value = 0
 
         Try
-            If count = 1 Then
+            If errflg = 1 Then
 
                 Exit Try
             Else
@@ -253,17 +253,17 @@ Public Class AutobetForm
 
                 labelAutobet.Text = "全自動投票を行っています (" & (raceindex + 1) & "/" & racecount & ")"
 
-                Dim nywday As String = Mid(frmMain.lstRace.Items(raceindex), 1, 8)
-                Dim readdd As String = Mid(frmMain.lstRace.Items(raceindex), 1, 8) + Mid(frmMain.lstRace.Items(raceindex), 13, 2) + Mid(frmMain.lstRace.Items(raceindex), 25, 2)
-                Dim nowhour, purehour As Integer
-                purehour = Mid(readdd, 9, 2)
-                nowhour = Mid(readdd, 11, 2)
+                Dim strRaceday As String = Mid(frmMain.lstRace.Items(raceindex), 1, 8)
+                Dim strRacekey As String = Mid(frmMain.lstRace.Items(raceindex), 1, 8) + Mid(frmMain.lstRace.Items(raceindex), 13, 2) + Mid(frmMain.lstRace.Items(raceindex), 25, 2)
+                Dim intRace, intJyo As Integer
+                intJyo = Mid(strRacekey, 9, 2)
+                intRace = Mid(strRacekey, 11, 2)
                 ' Columns 30-33 and 37-38 of the list item. HorseCount is stored in standardModule
                 ' for the module calls below.
-                nowRacenum = Val(Mid(frmMain.lstRace.Items(raceindex), 30, 4))
+                kyori = Val(Mid(frmMain.lstRace.Items(raceindex), 30, 4))
                 standardModule.HorseCount = Val(Mid(frmMain.lstRace.Items(raceindex), 37, 2))
                 For k = 1 To HorseCount
-                    clcshoure2(k) = 0
+                    clcExpectationFuku(k) = 0
 
                     For j = 1 To HorseCount
 
@@ -280,35 +280,35 @@ Public Class AutobetForm
                 ' A fixed bound of 18 is used regardless of HorseCount. These arrays are
                 ' dimensioned to 28.
                 For k = 1 To 18 '全配列を０クリア
-                    tansho1(k) = 0
+                    odbtan(k) = 0
                     odbfuku(k) = 0
-                    tansho2(k) = 0
-                    tansho1before(k) = 0
+                    odbfukulow(k) = 0
+                    odbtanbefore(k) = 0
                     odbfukubefore(k) = 0
-                    tansho2before(k) = 0
-                    tansho1after(k) = 0
-                    clcshoure2(k) = 0
+                    odbfukulowbefore(k) = 0
+                    kakurituByTan(k) = 0
+                    clcExpectationFuku(k) = 0
                 Next
                 ' The first read goes into the *before arrays, and the read 140 s later goes into
                 ' the live arrays. The extrapolation below depends on this order.
-                frmMain.odsget(readdd, nywday, tansho1before, odbfukubefore, tansho2before, odbwakurenbefore, odbumarenbefore, odbwide2before, odbwidebefore, odbumatanbefore, odbsanrenpukubefore, odbsanrentanbefore, Expecumbefore, oddsFlag)
+                frmMain.odsget(strRacekey, strRaceday, odbtanbefore, odbfukubefore, odbfukulowbefore, odbwakurenbefore, odbumarenbefore, odbwidehighbefore, odbwidebefore, odbumatanbefore, odbsanrenpukubefore, odbsanrentanbefore, odsTansumbefore, odsMesgskip)
                 ' Blocks the UI thread for 140 s. No repaint, timer tick or Cancel click is
                 ' handled until it returns.
                 Thread.Sleep(timetoBeginGetOdds - timetoVote)
 
-                frmMain.odsget(readdd, nywday, tansho1, odbfuku, tansho2, odbwakuren, odbumaren, odbwide2, odbwide, odbumatan, odbsanrenpuku, odbsanrentan, Expecum, oddsFlag)
+                frmMain.odsget(strRacekey, strRaceday, odbtan, odbfuku, odbfukulow, odbwakuren, odbumaren, odbwidehigh, odbwide, odbumatan, odbsanrenpuku, odbsanrentan, odsTansum, odsMesgskip)
 
                 For k = 1 To 18
                     ' Linear extrapolation past the second reading by 0.4 of the change. Example:
-                    ' before 5.0, after 4.5 gives 4.5 + 0.4 * (4.5 - 5.0) = 4.3. Only tansho1,
-                    ' odbfuku, tansho2, odbwide2, odbwide and odbsanrenpuku are extrapolated; the
-                    ' other bet types use the second reading as read.
-                    tansho1(k) = tansho1(k) + 0.4 * (tansho1(k) - tansho1before(k))
+                    ' before 5.0, after 4.5 gives 4.5 + 0.4 * (4.5 - 5.0) = 4.3. Only odbtan,
+                    ' odbfuku, odbfukulow, odbwidehigh, odbwide and odbsanrenpuku are extrapolated;
+                    ' the other bet types use the second reading as read.
+                    odbtan(k) = odbtan(k) + 0.4 * (odbtan(k) - odbtanbefore(k))
                     odbfuku(k) = odbfuku(k) + 0.4 * (odbfuku(k) - odbfukubefore(k))
-                    tansho2(k) = tansho2(k) + 0.4 * (tansho2(k) - tansho2before(k))
+                    odbfukulow(k) = odbfukulow(k) + 0.4 * (odbfukulow(k) - odbfukulowbefore(k))
 
                     For j = 1 To 18
-                        odbwide2(k, j) = odbwide2(k, j) + 0.4 * (odbwide2(k, j) - odbwide2before(k, j))
+                        odbwidehigh(k, j) = odbwidehigh(k, j) + 0.4 * (odbwidehigh(k, j) - odbwidehighbefore(k, j))
                         odbwide(k, j) = odbwide(k, j) + 0.4 * (odbwide(k, j) - odbwidebefore(k, j))
                         For i = 1 To 18
                             odbsanrenpuku(i, j, k) = odbsanrenpuku(i, j, k) + 0.4 * (odbsanrenpuku(i, j, k) - odbsanrenpukubefore(i, j, k))
@@ -316,75 +316,75 @@ Public Class AutobetForm
                     Next
                 Next
 
-                frmMain.DMget(nywday, purehour, nowhour, haiti, count)
+                frmMain.DMget(strRaceday, intJyo, intRace, miningData, errflg)
 
-                ' A count of 1 from DMget means the data could not be read; the race is skipped.
-                If count = 1 Then
+                ' An errflg of 1 from DMget means the data could not be read; the race is skipped.
+                If errflg = 1 Then
                     MsgBox("データが取得できませんでした")
                     Exit Try
                 End If
 
-                frmMain.SouhaTimeget(nywday, purehour, nowhour, syukeitime, odddaynext, nowRacenum)
+                frmMain.SouhaTimeget(strRaceday, intJyo, intRace, souhaTime, souhaSpeed, kyori)
 
-                standardModule.module_torikesiZenhan(tohyorikakuokuri, uchikiribanumacount, uchikiribanuma, uchikiribanuma1, arraykent, Expecum, tansho1, tansho2, odbfuku, odbwakuren, odbumaren, odbwide2, odbwide, odbumatan, odbsanrenpuku, odbsanrentan, haiti)
-                bunbofuku = standardModule.module_calcSijirituFuku(HorseCount, odbfuku)
-                tanshopro = standardModule.module_calcSijirituTanFine(tansho1, tansho1, tanshopro)
-                doroppai = standardModule.module_calcUmatanSijirituFine(odbumatan, odbumatan, doroppai)
+                standardModule.module_torikesiZenhan(intWakunum, torikesitosu, torikesiflag, wakukesisu, wakukesiflag, odsTansum, odbtan, odbfukulow, odbfuku, odbwakuren, odbumaren, odbwidehigh, odbwide, odbumatan, odbsanrenpuku, odbsanrentan, miningData)
+                sijirituFuku = standardModule.module_calcSijirituFuku(HorseCount, odbfuku)
+                sijirituTan = standardModule.module_calcSijirituTanFine(odbtan, odbtan, sijirituTan)
+                sijirituUmatan = standardModule.module_calcUmatanSijirituFine(odbumatan, odbumatan, sijirituUmatan)
 
-                frmMain.Tanshop1calc(HorseCount, tanshopro, tansho1after)
-                frmMain.Tanshop2calc(HorseCount, doroppai, tansho2after)
-                ' The sortingback calls below reuse the nextIndex filled here, so this call must
+                frmMain.Tanshop1calc(HorseCount, sijirituTan, kakurituByTan)
+                frmMain.Tanshop2calc(HorseCount, sijirituUmatan, kakurituByUmatan)
+                ' The sortingback calls below reuse the sortIndex filled here, so this call must
                 ' come first.
-                frmMain.sorting(HorseCount, haiti, nextIndex)
-                frmMain.TanshopMining(HorseCount, haiti, nowRacenum, tansho1afterBlock, tansho2afterBlock)
-                frmMain.sortingback(HorseCount, tansho2afterBlock, nextIndex)
-                frmMain.sortingback(HorseCount, haiti, nextIndex)
-                frmMain.sortingback(HorseCount, tansho1afterBlock, nextIndex)
+                frmMain.sorting(HorseCount, miningData, sortIndex)
+                frmMain.TanshopMining(HorseCount, miningData, kyori, miningSpeed, kakurituByMining)
+                frmMain.sortingback(HorseCount, kakurituByMining, sortIndex)
+                frmMain.sortingback(HorseCount, miningData, sortIndex)
+                frmMain.sortingback(HorseCount, miningSpeed, sortIndex)
 
-                Shoreid = standardModule.module_clcTanshop(Expecum, konrisogaku, tansho1after, tansho2after, Shore1, tansho2afterBlock)
+                kakurituTan = standardModule.module_clcTanshop(odsTansum, odsSanrentansum, kakurituByTan, kakurituByUmatan, clcTanshop3, kakurituByMining)
 
-                shoure2 = standardModule.module_simplecalcFuku(HorseCount, Shoreid, shoure2, shoureid2)
-                waku = standardModule.module_simplecalcWakuren(HorseCount, uchikiribanumacount, uchikiribanuma, Shoreid, waku)
-                uma = standardModule.module_simplecalcUmaren(HorseCount, Shoreid, uma)
-                wide = standardModule.module_simplecalcWide(HorseCount, shoureid2, wide)
-                umatan = standardModule.module_simplecalcUmatan(HorseCount, Shoreid, umatan)
-                san = standardModule.module_simplecalcSanrenpuku(HorseCount, shoureid2, san)
+                kakurituFuku = standardModule.module_simplecalcFuku(HorseCount, kakurituTan, kakurituFuku, kakurituSanrentan)
+                waku = standardModule.module_simplecalcWakuren(HorseCount, torikesitosu, torikesiflag, kakurituTan, waku)
+                uma = standardModule.module_simplecalcUmaren(HorseCount, kakurituTan, uma)
+                wide = standardModule.module_simplecalcWide(HorseCount, kakurituSanrentan, wide)
+                umatan = standardModule.module_simplecalcUmatan(HorseCount, kakurituTan, umatan)
+                san = standardModule.module_simplecalcSanrenpuku(HorseCount, kakurituSanrentan, san)
 
                 '期待値の計算
-                If Expecum > 0.01 Then
-                    clctan = standardModule.module_clcExpectationTan(Shoreid, tansho1, clctan)
+                If odsTansum > 0.01 Then
+                    clctan = standardModule.module_clcExpectationTan(kakurituTan, odbtan, clctan)
 
                     ' With fewer than 8 horses the simple fuku expectation is used instead of the
                     ' fine one.
                     If HorseCount < 8 Then
-                        clcshoure2 = standardModule.module_clcExpectationFukuSimple(shoure2, odbfuku, tansho2, clcshoure2)
+                        clcExpectationFuku = standardModule.module_clcExpectationFukuSimple(kakurituFuku, odbfuku, odbfukulow, clcExpectationFuku)
                     Else
-                        clcshoure2 = standardModule.module_clcExpectationFukuFine(HorseCount, bunbofuku, shoureid2, clcshoure2)
+                        clcExpectationFuku = standardModule.module_clcExpectationFukuFine(HorseCount, sijirituFuku, kakurituSanrentan, clcExpectationFuku)
                     End If
 
                     clcwaku = standardModule.module_clcExpectationWakuren(waku, odbwakuren, clcwaku)
                     clcuma = standardModule.module_clcExpectationUmaren(uma, odbumaren, clcuma)
-                    clcwide = standardModule.module_clcExpectationWide(wide, odbwide, odbwide2, clcwide)
+                    clcwide = standardModule.module_clcExpectationWide(wide, odbwide, odbwidehigh, clcwide)
                     clcumatan = standardModule.module_clcExpectationUmatan(umatan, odbumatan, clcumatan)
                     clcsanrenpuku = standardModule.module_clcExpectationSanrenpuku(san, odbsanrenpuku, clcsanrenpuku)
-                    clcsanrentan = standardModule.module_clcExpectationSanrentan(shoureid2, odbsanrentan, clcsanrentan)
+                    clcsanrentan = standardModule.module_clcExpectationSanrentan(kakurituSanrentan, odbsanrentan, clcsanrentan)
 
                 End If
 
-                standardModule.module_torikesiKohan(tohyorikakuokuri, uchikiribanumacount, uchikiribanuma, uchikiribanuma1, arraykent, Expecum, tansho1, tansho2, odbfuku, odbwakuren, odbumaren, odbwide2, odbwide, odbumatan, odbsanrenpuku, odbsanrentan, haiti, tansho1after, tansho2after, Shoreid, shoure2, clcshoure2, clcwaku, clcuma, clcwide, clcumatan, clcsanrenpuku, clcsanrentan)
+                standardModule.module_torikesiKohan(intWakunum, torikesitosu, torikesiflag, wakukesisu, wakukesiflag, odsTansum, odbtan, odbfukulow, odbfuku, odbwakuren, odbumaren, odbwidehigh, odbwide, odbumatan, odbsanrenpuku, odbsanrentan, miningData, kakurituByTan, kakurituByUmatan, kakurituTan, kakurituFuku, clcExpectationFuku, clcwaku, clcuma, clcwide, clcumatan, clcsanrenpuku, clcsanrentan)
 
                 ' These results overwrite the expectations computed above for every bet type
                 ' except tansho.
-                If Expecum > 0.01 Then
-                    clcshoure2 = standardModule.module_clcExpectationFukuImprove(tansho1after, tansho2after, tansho2afterBlock, tansho1, shoure2, clcshoure2)
-                    clcwaku = standardModule.module_clcExpectation_2A_Improve(HorseCount, tansho1after, tansho2after, tansho2afterBlock, odbwakuren, clcwaku)
-                    clcuma = standardModule.module_clcExpectation_2B_Improve(tansho1after, tansho2after, tansho2afterBlock, odbumaren, clcuma)
-                    clcwide = standardModule.module_clcExpectation_2B_Improve(tansho1after, tansho2after, tansho2afterBlock, odbwide, clcwide)
-                    clcumatan = standardModule.module_clcExpectation_2B_Improve(tansho1after, tansho2after, tansho2afterBlock, odbumatan, clcumatan)
-                    clcsanrenpuku = standardModule.module_clcExpectation_3_Improve(tansho1after, tansho2after, tansho2afterBlock, odbsanrenpuku, clcsanrenpuku)
-                    clcsanrentan = standardModule.module_clcExpectation_3_Improve(tansho1after, tansho2after, tansho2afterBlock, odbsanrentan, clcsanrentan)
+                If odsTansum > 0.01 Then
+                    clcExpectationFuku = standardModule.module_clcExpectationFukuImprove(kakurituByTan, kakurituByUmatan, kakurituByMining, odbtan, kakurituFuku, clcExpectationFuku)
+                    clcwaku = standardModule.module_clcExpectation_2A_Improve(HorseCount, kakurituByTan, kakurituByUmatan, kakurituByMining, odbwakuren, clcwaku)
+                    clcuma = standardModule.module_clcExpectation_2B_Improve(kakurituByTan, kakurituByUmatan, kakurituByMining, odbumaren, clcuma)
+                    clcwide = standardModule.module_clcExpectation_2B_Improve(kakurituByTan, kakurituByUmatan, kakurituByMining, odbwide, clcwide)
+                    clcumatan = standardModule.module_clcExpectation_2B_Improve(kakurituByTan, kakurituByUmatan, kakurituByMining, odbumatan, clcumatan)
+                    clcsanrenpuku = standardModule.module_clcExpectation_3_Improve(kakurituByTan, kakurituByUmatan, kakurituByMining, odbsanrenpuku, clcsanrenpuku)
+                    clcsanrentan = standardModule.module_clcExpectation_3_Improve(kakurituByTan, kakurituByUmatan, kakurituByMining, odbsanrentan, clcsanrentan)
                     For k = 1 To 18
-                        clcExpectationsum += clcshoure2(k)
+                        clcExpectationsum += clcExpectationFuku(k)
                     Next
                 End If
 
@@ -395,11 +395,11 @@ Public Class AutobetForm
                     For k = 1 To HorseCount
                         ' All three tests are strict. Odds equal to a bound, or an expectation
                         ' equal to its bound, are not bet. Val turns a non-numeric box into 0.
-                        If clctan(k) > Val(ExpectationBoundTan.Text) And tansho1(k) < Val(HigherBoundTan.Text) And tansho1(k) > Val(LowerBoundTan.Text) Then
+                        If clctan(k) > Val(ExpectationBoundTan.Text) And odbtan(k) < Val(HigherBoundTan.Text) And odbtan(k) > Val(LowerBoundTan.Text) Then
                             ' One CSV line per bet: yyyy/mm/dd, columns 13-14, columns 25-26,
                             ' bet-type code 01-08, horse or frame numbers as NN-NN-NN padded with
                             ' 00, and stake. Example: horse 3 in fuku gives "02,03-00-00,400".
-                            concatodds = concatodds & Mid(frmMain.lstRace.Items(raceindex), 1, 4) & "/" & Mid(frmMain.lstRace.Items(raceindex), 5, 2) & "/" & Mid(frmMain.lstRace.Items(raceindex), 7, 2) & "," & Mid(frmMain.lstRace.Items(raceindex), 13, 2) & "," & Mid(frmMain.lstRace.Items(raceindex), 25, 2) & "," & "01," & k.ToString("00") & "-00-00," & BetAmountTan.Text & vbCrLf
+                            kaime = kaime & Mid(frmMain.lstRace.Items(raceindex), 1, 4) & "/" & Mid(frmMain.lstRace.Items(raceindex), 5, 2) & "/" & Mid(frmMain.lstRace.Items(raceindex), 7, 2) & "," & Mid(frmMain.lstRace.Items(raceindex), 13, 2) & "," & Mid(frmMain.lstRace.Items(raceindex), 25, 2) & "," & "01," & k.ToString("00") & "-00-00," & BetAmountTan.Text & vbCrLf
                             tohyokaisu += 1
                         End If
                     Next
@@ -407,8 +407,8 @@ Public Class AutobetForm
 
                 If chkBuyFuku.Checked = True Then
                     For k = 1 To HorseCount
-                        If clcshoure2(k) > Val(ExpectationBoundFuku.Text) And tansho2(k) < Val(HigherBoundFuku.Text) And tansho2(k) > Val(LowerBoundFuku.Text) Then
-                            concatodds = concatodds & Mid(frmMain.lstRace.Items(raceindex), 1, 4) & "/" & Mid(frmMain.lstRace.Items(raceindex), 5, 2) & "/" & Mid(frmMain.lstRace.Items(raceindex), 7, 2) & "," & Mid(frmMain.lstRace.Items(raceindex), 13, 2) & "," & Mid(frmMain.lstRace.Items(raceindex), 25, 2) & "," & "02," & k.ToString("00") & "-00-00," & BetAmountFuku.Text & vbCrLf
+                        If clcExpectationFuku(k) > Val(ExpectationBoundFuku.Text) And odbfukulow(k) < Val(HigherBoundFuku.Text) And odbfukulow(k) > Val(LowerBoundFuku.Text) Then
+                            kaime = kaime & Mid(frmMain.lstRace.Items(raceindex), 1, 4) & "/" & Mid(frmMain.lstRace.Items(raceindex), 5, 2) & "/" & Mid(frmMain.lstRace.Items(raceindex), 7, 2) & "," & Mid(frmMain.lstRace.Items(raceindex), 13, 2) & "," & Mid(frmMain.lstRace.Items(raceindex), 25, 2) & "," & "02," & k.ToString("00") & "-00-00," & BetAmountFuku.Text & vbCrLf
                             tohyokaisu += 1
                         End If
                     Next
@@ -419,7 +419,7 @@ Public Class AutobetForm
                     For i = 1 To 8
                         For k = i To 8
                             If clcwaku(i, k) > Val(ExpectationBoundWakuren.Text) And odbwakuren(i, k) < Val(HigherBoundWakuren.Text) And odbwakuren(i, k) > Val(LowerBoundWakuren.Text) Then
-                                concatodds = concatodds & Mid(frmMain.lstRace.Items(raceindex), 1, 4) & "/" & Mid(frmMain.lstRace.Items(raceindex), 5, 2) & "/" & Mid(frmMain.lstRace.Items(raceindex), 7, 2) & "," & Mid(frmMain.lstRace.Items(raceindex), 13, 2) & "," & Mid(frmMain.lstRace.Items(raceindex), 25, 2) & "," & "03," & i.ToString("00") & "-" & k.ToString("00") & "-00," & BetAmountWakuren.Text & vbCrLf
+                                kaime = kaime & Mid(frmMain.lstRace.Items(raceindex), 1, 4) & "/" & Mid(frmMain.lstRace.Items(raceindex), 5, 2) & "/" & Mid(frmMain.lstRace.Items(raceindex), 7, 2) & "," & Mid(frmMain.lstRace.Items(raceindex), 13, 2) & "," & Mid(frmMain.lstRace.Items(raceindex), 25, 2) & "," & "03," & i.ToString("00") & "-" & k.ToString("00") & "-00," & BetAmountWakuren.Text & vbCrLf
                                 tohyokaisu += 1
                             End If
                         Next
@@ -432,7 +432,7 @@ Public Class AutobetForm
                         ' number first.
                         For k = i To HorseCount
                             If clcuma(i, k) > Val(ExpectationBoundUmaren.Text) And odbumaren(i, k) < Val(HigherBoundUmaren.Text) And odbumaren(i, k) > Val(LowerBoundUmaren.Text) Then
-                                concatodds = concatodds & Mid(frmMain.lstRace.Items(raceindex), 1, 4) & "/" & Mid(frmMain.lstRace.Items(raceindex), 5, 2) & "/" & Mid(frmMain.lstRace.Items(raceindex), 7, 2) & "," & Mid(frmMain.lstRace.Items(raceindex), 13, 2) & "," & Mid(frmMain.lstRace.Items(raceindex), 25, 2) & "," & "04," & i.ToString("00") & "-" & k.ToString("00") & "-00," & BetAmountUmaren.Text & vbCrLf
+                                kaime = kaime & Mid(frmMain.lstRace.Items(raceindex), 1, 4) & "/" & Mid(frmMain.lstRace.Items(raceindex), 5, 2) & "/" & Mid(frmMain.lstRace.Items(raceindex), 7, 2) & "," & Mid(frmMain.lstRace.Items(raceindex), 13, 2) & "," & Mid(frmMain.lstRace.Items(raceindex), 25, 2) & "," & "04," & i.ToString("00") & "-" & k.ToString("00") & "-00," & BetAmountUmaren.Text & vbCrLf
                                 tohyokaisu += 1
                             End If
                         Next
@@ -442,7 +442,7 @@ Public Class AutobetForm
                     For i = 1 To HorseCount
                         For k = i To HorseCount
                             If clcwide(i, k) > Val(ExpectationBoundWide.Text) And odbwide(i, k) < Val(HigherBoundWide.Text) And odbwide(i, k) > Val(LowerBoundWide.Text) Then
-                                concatodds = concatodds & Mid(frmMain.lstRace.Items(raceindex), 1, 4) & "/" & Mid(frmMain.lstRace.Items(raceindex), 5, 2) & "/" & Mid(frmMain.lstRace.Items(raceindex), 7, 2) & "," & Mid(frmMain.lstRace.Items(raceindex), 13, 2) & "," & Mid(frmMain.lstRace.Items(raceindex), 25, 2) & "," & "05," & i.ToString("00") & "-" & k.ToString("00") & "-00," & BetAmountWide.Text & vbCrLf
+                                kaime = kaime & Mid(frmMain.lstRace.Items(raceindex), 1, 4) & "/" & Mid(frmMain.lstRace.Items(raceindex), 5, 2) & "/" & Mid(frmMain.lstRace.Items(raceindex), 7, 2) & "," & Mid(frmMain.lstRace.Items(raceindex), 13, 2) & "," & Mid(frmMain.lstRace.Items(raceindex), 25, 2) & "," & "05," & i.ToString("00") & "-" & k.ToString("00") & "-00," & BetAmountWide.Text & vbCrLf
                                 tohyokaisu += 1
                             End If
                         Next
@@ -454,7 +454,7 @@ Public Class AutobetForm
                         ' Umatan is ordered, so both i-k and k-i are tested.
                         For k = 1 To HorseCount
                             If clcumatan(i, k) > Val(ExpectationBoundUmatan.Text) And odbumatan(i, k) < Val(HigherBoundUmatan.Text) And odbumatan(i, k) > Val(LowerBoundUmatan.Text) Then
-                                concatodds = concatodds & Mid(frmMain.lstRace.Items(raceindex), 1, 4) & "/" & Mid(frmMain.lstRace.Items(raceindex), 5, 2) & "/" & Mid(frmMain.lstRace.Items(raceindex), 7, 2) & "," & Mid(frmMain.lstRace.Items(raceindex), 13, 2) & "," & Mid(frmMain.lstRace.Items(raceindex), 25, 2) & "," & "06," & i.ToString("00") & "-" & k.ToString("00") & "-00," & BetAmountUmatan.Text & vbCrLf
+                                kaime = kaime & Mid(frmMain.lstRace.Items(raceindex), 1, 4) & "/" & Mid(frmMain.lstRace.Items(raceindex), 5, 2) & "/" & Mid(frmMain.lstRace.Items(raceindex), 7, 2) & "," & Mid(frmMain.lstRace.Items(raceindex), 13, 2) & "," & Mid(frmMain.lstRace.Items(raceindex), 25, 2) & "," & "06," & i.ToString("00") & "-" & k.ToString("00") & "-00," & BetAmountUmatan.Text & vbCrLf
                                 tohyokaisu += 1
                             End If
                         Next
@@ -468,7 +468,7 @@ Public Class AutobetForm
                         For j = i + 1 To HorseCount
                             For k = j + 1 To HorseCount
                                 If clcsanrenpuku(i, j, k) > Val(ExpectationBoundSanrenpuku.Text) And odbsanrenpuku(i, j, k) < Val(HigherBoundSanrenpuku.Text) And odbsanrenpuku(i, j, k) > Val(LowerBoundSanrenpuku.Text) Then
-                                    concatodds = concatodds & Mid(frmMain.lstRace.Items(raceindex), 1, 4) & "/" & Mid(frmMain.lstRace.Items(raceindex), 5, 2) & "/" & Mid(frmMain.lstRace.Items(raceindex), 7, 2) & "," & Mid(frmMain.lstRace.Items(raceindex), 13, 2) & "," & Mid(frmMain.lstRace.Items(raceindex), 25, 2) & "," & "07," & i.ToString("00") & "-" & j.ToString("00") & "-" & k.ToString("00") & "," & BetAmountSanrenpuku.Text & vbCrLf
+                                    kaime = kaime & Mid(frmMain.lstRace.Items(raceindex), 1, 4) & "/" & Mid(frmMain.lstRace.Items(raceindex), 5, 2) & "/" & Mid(frmMain.lstRace.Items(raceindex), 7, 2) & "," & Mid(frmMain.lstRace.Items(raceindex), 13, 2) & "," & Mid(frmMain.lstRace.Items(raceindex), 25, 2) & "," & "07," & i.ToString("00") & "-" & j.ToString("00") & "-" & k.ToString("00") & "," & BetAmountSanrenpuku.Text & vbCrLf
                                     tohyokaisu += 1
                                 End If
                             Next
@@ -481,7 +481,7 @@ Public Class AutobetForm
 
                             For k = 1 To HorseCount
                                 If clcsanrentan(i, j, k) > Val(ExpectationBoundSanrentan.Text) And odbsanrentan(i, j, k) < Val(HigherBoundsanrentan.Text) And odbsanrentan(i, j, k) > Val(LowerBoundSanrentan.Text) Then
-                                    concatodds = concatodds & Mid(frmMain.lstRace.Items(raceindex), 1, 4) & "/" & Mid(frmMain.lstRace.Items(raceindex), 5, 2) & "/" & Mid(frmMain.lstRace.Items(raceindex), 7, 2) & "," & Mid(frmMain.lstRace.Items(raceindex), 13, 2) & "," & Mid(frmMain.lstRace.Items(raceindex), 25, 2) & "," & "08," & i.ToString("00") & "-" & j.ToString("00") & "-" & k.ToString("00") & "," & BetAmountSanrentan.Text & vbCrLf
+                                    kaime = kaime & Mid(frmMain.lstRace.Items(raceindex), 1, 4) & "/" & Mid(frmMain.lstRace.Items(raceindex), 5, 2) & "/" & Mid(frmMain.lstRace.Items(raceindex), 7, 2) & "," & Mid(frmMain.lstRace.Items(raceindex), 13, 2) & "," & Mid(frmMain.lstRace.Items(raceindex), 25, 2) & "," & "08," & i.ToString("00") & "-" & j.ToString("00") & "-" & k.ToString("00") & "," & BetAmountSanrentan.Text & vbCrLf
                                     tohyokaisu += 1
                                 End If
                             Next
@@ -494,9 +494,9 @@ Public Class AutobetForm
 
                     ' FileMode.Create replaces any earlier file for the same race. Output is
                     ' Shift_JIS.
-                    Dim myi2 As New IO.StreamWriter(New IO.FileStream(filename, IO.FileMode.Create), System.Text.Encoding.GetEncoding("Shift_jis")) '書き込む
-                    myi2.Write(concatodds)
-                    myi2.Close()
+                    Dim filestream As New IO.StreamWriter(New IO.FileStream(filename, IO.FileMode.Create), System.Text.Encoding.GetEncoding("Shift_jis")) '書き込む
+                    filestream.Write(kaime)
+                    filestream.Close()
                     prgtextAutobet.Text = filename + "に書き込みました。" + vbCrLf + prgtextAutobet.Text
 
                 End If

@@ -63,14 +63,14 @@ Public Class ShukeiProgress
 
     Private Sub ShukeiProgress_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
         Dim prgcount As Integer = 1
-        Dim torikesiNum As Integer
+        Dim intWakunum As Integer
         Dim writer As Integer
         Dim kyori As Integer
         Dim errflg As Integer = 0
-        Dim odsflg As Integer = 1
+        Dim odsMesgskip As Integer = 1
 
-        Dim wariuma As Single = 0
-        Dim odds As Single = 0
+        Dim odsSanrentansum As Single = 0
+        Dim odsTansum As Single = 0
         Dim oddsTan(28) As Single
         Dim odsUmatan(28, 28) As Single
         Dim oddslowFuku(28) As Single
@@ -79,10 +79,10 @@ Public Class ShukeiProgress
         Dim miningSpeed(28) As Single
 
         Dim resulthtml As String
-        Dim wakuNum As Integer
-        Dim wakuban(28) As Integer
-        Dim honsu As Integer
-        Dim torikesiUma(9) As Integer
+        Dim torikesitosu As Integer
+        Dim torikesiflag(28) As Integer
+        Dim wakukesisu As Integer
+        Dim wakukesiflag(9) As Integer
 
         Dim sijirituTan(28) As Single
         Dim sijirituFuku(28) As Single
@@ -164,13 +164,13 @@ Public Class ShukeiProgress
             prgbarShukei.Value += 1
             labelShukei.Text = "データの集計を行っています (" & prgcount + 1 & "/" & racecount & ")"
 
-            ' The list item is read by fixed columns. strget is characters 1–8. strday is those
-            ' eight plus characters 13–14 and 25–26. So day is item characters 13–14 and
-            ' racenumstr is 25–26.
-            Dim strget As String = Mid(frmMain.lstRace.Items(prgcount), 1, 8)
-            Dim strday As String = Mid(frmMain.lstRace.Items(prgcount), 1, 8) & Mid(frmMain.lstRace.Items(prgcount), 13, 2) & Mid(frmMain.lstRace.Items(prgcount), 25, 2)
-            Dim day As Integer = Mid(strday, 9, 2)
-            Dim racenumstr As Integer = Mid(strday, 11, 2)
+            ' The list item is read by fixed columns. strRaceday is characters 1–8. strRacekey is
+            ' those eight plus characters 13–14 and 25–26. So intJyo is item characters 13–14
+            ' and intRace is 25–26.
+            Dim strRaceday As String = Mid(frmMain.lstRace.Items(prgcount), 1, 8)
+            Dim strRacekey As String = Mid(frmMain.lstRace.Items(prgcount), 1, 8) & Mid(frmMain.lstRace.Items(prgcount), 13, 2) & Mid(frmMain.lstRace.Items(prgcount), 25, 2)
+            Dim intJyo As Integer = Mid(strRacekey, 9, 2)
+            Dim intRace As Integer = Mid(strRacekey, 11, 2)
 
             ' Val gives 0 for text that is not a number. A HorseCount of 0 skips every per-horse
             ' loop below and writes no rows for that race.
@@ -226,22 +226,22 @@ Public Class ShukeiProgress
                 Next
             Next
 
-            frmMain.odsget(strday, strget, oddsTan, oddshighFuku, oddslowFuku, odsWakurenbuff, odsUmarenbuff, odsWidehighbuff, odsWidelowbuff, odsUmatan, odsSanrenpukubuff, odsSanrentanbuff, odds, odsflg)
+            frmMain.odsget(strRacekey, strRaceday, oddsTan, oddshighFuku, oddslowFuku, odsWakurenbuff, odsUmarenbuff, odsWidehighbuff, odsWidelowbuff, odsUmatan, odsSanrenpukubuff, odsSanrentanbuff, odsTansum, odsMesgskip)
 
             ' A failure here ends the whole run, not just this race. Rows already written stay in
             ' the CSV, no HTML summary is built, and Me.Close is not reached from this path.
-            frmMain.DMget(strget, day, racenumstr, miningData, errflg)
+            frmMain.DMget(strRaceday, intJyo, intRace, miningData, errflg)
             If errflg = 1 Then
                 MsgBox("データが取得できませんでした")
                 Exit Sub
             End If
-            frmMain.HRget(strget, day, racenumstr, umabanTan, umabanFuku, umabanWakuren, umabanUmaren, umabanWide, umabanUmatan, umabanSanrenpuku, umabanSanrentan, _
+            frmMain.HRget(strRaceday, intJyo, intRace, umabanTan, umabanFuku, umabanWakuren, umabanUmaren, umabanWide, umabanUmatan, umabanSanrenpuku, umabanSanrentan, _
                           haraiTan, haraiFuku, haraiWakuren, haraiUmaren, haraiWide, haraiUmatan, haraiSanrenpuku, haraiSanrentan)
 
 
             ' This runs before any support rate or probability is derived from the odds and mining
             ' arrays. module_torikesiKohan gets the same arrays after the first expectation pass.
-            Call module_torikesiZenhan(torikesiNum, wakuNum, wakuban, honsu, torikesiUma, odds, oddsTan, oddslowFuku, oddshighFuku, odsWakurenbuff, odsUmarenbuff, odsWidehighbuff, odsWidelowbuff, odsUmatan, odsSanrenpukubuff, odsSanrentanbuff, miningData)
+            Call module_torikesiZenhan(intWakunum, torikesitosu, torikesiflag, wakukesisu, wakukesiflag, odsTansum, oddsTan, oddslowFuku, oddshighFuku, odsWakurenbuff, odsUmarenbuff, odsWidehighbuff, odsWidelowbuff, odsUmatan, odsSanrenpukubuff, odsSanrentanbuff, miningData)
             sijirituTan = module_calcSijirituTan(oddsTan, sijirituTan)
             sijirituFuku = module_calcSijirituFuku(HorseCount, oddshighFuku)
             sijirituUmatan = module_calcSijirituUmatan(odsUmatan, sijirituUmatan)
@@ -259,16 +259,16 @@ Public Class ShukeiProgress
             frmMain.sortingback(HorseCount, miningSpeed, sortIndex)
             frmMain.sortingback(HorseCount, miningData, sortIndex)
 
-            kakurituTan = module_clcTanshop(odds, wariuma, kakurituByTan, kakurituByUmatan, kakurituBySanrentan, kakurituByMining)
+            kakurituTan = module_clcTanshop(odsTansum, odsSanrentansum, kakurituByTan, kakurituByUmatan, kakurituBySanrentan, kakurituByMining)
             kakurituFuku = module_simplecalcFuku(HorseCount, kakurituTan, kakurituFuku, kakurituSanrentan)
-            kakurituWakuren = module_simplecalcWakuren(HorseCount, wakuNum, wakuban, kakurituTan, kakurituWakuren)
+            kakurituWakuren = module_simplecalcWakuren(HorseCount, torikesitosu, torikesiflag, kakurituTan, kakurituWakuren)
             kakurituUmaren = module_simplecalcUmaren(HorseCount, kakurituTan, kakurituUmaren)
             kakurituWide = module_simplecalcWide(HorseCount, kakurituSanrentan, kakurituWide)
             kakurituUmatan = module_simplecalcUmatan(HorseCount, kakurituTan, kakurituUmatan)
             kakurituSanrenpuku = module_simplecalcSanrenpuku(HorseCount, kakurituSanrentan, kakurituSanrenpuku)
-            ' Expectations are computed only when odds exceed 0.01. Otherwise the arrays keep
+            ' Expectations are computed only when odsTansum exceeds 0.01. Otherwise the arrays keep
             ' their earlier contents, and zero entries fall into band 0 of the tally.
-            If odds > 0.01 Then
+            If odsTansum > 0.01 Then
                 ' Fields under 8 runners use the high/low place odds directly. Fields of 8 or more
                 ' use place support rates and trifecta probabilities.
                 If HorseCount < 8 Then
@@ -283,12 +283,12 @@ Public Class ShukeiProgress
                 clcExpectationSanrenpuku = module_clcExpectationSanrenpuku(kakurituSanrenpuku, odsSanrenpukubuff, clcExpectationSanrenpuku)
                 clcExpectationSanrentan = module_clcExpectationSanrentan(kakurituSanrentan, odsSanrentanbuff, clcExpectationSanrentan)
             End If
-            Call module_torikesiKohan(torikesiNum, wakuNum, wakuban, honsu, torikesiUma, odds, oddsTan, oddslowFuku, oddshighFuku, odsWakurenbuff, odsUmarenbuff, _
+            Call module_torikesiKohan(intWakunum, torikesitosu, torikesiflag, wakukesisu, wakukesiflag, odsTansum, oddsTan, oddslowFuku, oddshighFuku, odsWakurenbuff, odsUmarenbuff, _
                                     odsWidehighbuff, odsWidelowbuff, odsUmatan, odsSanrenpukubuff, odsSanrentanbuff, miningData, kakurituByTan, kakurituByUmatan, kakurituTan, kakurituFuku, _
                                     clcExpectationFuku, clcExpectationWakuren, clcExpectationUmaren, clcExpectationWide, clcExpectationUmatan, clcExpectationSanrenpuku, clcExpectationSanrentan)
             ' This second pass overwrites every expectation array, so first-pass values only reach
             ' module_torikesiKohan. Wide is recomputed here from the low odds only.
-            If odds > 0.01 Then
+            If odsTansum > 0.01 Then
                 clcExpectationFuku = module_clcExpectationFukuImprove(kakurituByTan, kakurituByUmatan, kakurituByMining, oddsTan, kakurituFuku, clcExpectationFuku)
                 clcExpectationWakuren = module_clcExpectation_2A_Improve(HorseCount, kakurituByTan, kakurituByUmatan, kakurituByMining, odsWakurenbuff, clcExpectationWakuren)
                 clcExpectationUmaren = module_clcExpectation_2B_Improve(kakurituByTan, kakurituByUmatan, kakurituByMining, odsUmarenbuff, clcExpectationUmaren)

@@ -100,8 +100,8 @@ Partial Public Class frmMain
         Try
             ' Counting starts at 1, so strBameibuff(0) stays empty and the lookup in
             ' btnGetRace_Click starts at index 1.
-            Dim RaceInfocount As Integer = 1
-            Dim bamei As Integer = 0
+            Dim bameicount As Integer = 1
+            Dim racecount As Integer = 0
             ' Unused slots hold twelve 9s so Array.Sort puts them after every real race; only the
             ' first bamei entries are listed.
             Dim strRace(200) As String
@@ -163,8 +163,8 @@ Partial Public Class frmMain
                                         'レース情報レコード
                                         RaceInfo.SetData(strBuff)
 
-                                        strRace(bamei) = RaceInfo.id.Year + RaceInfo.id.MonthDay + Mid(RaceInfo.HassoTime, 1, 2) + Mid(RaceInfo.HassoTime, 3, 4) & RaceInfo.id.Year & RaceInfo.id.MonthDay & " " & objCodeConv.GetCodeName("2001", RaceInfo.id.JyoCD, "3") & "(" & RaceInfo.id.JyoCD & ")" & " " & RaceInfo.id.Kaiji & "回" & " " & RaceInfo.id.Nichiji & "日" & " " & RaceInfo.id.RaceNum & "R" & "  " & RaceInfo.Kyori & "m" & "  " & RaceInfo.TorokuTosu & "頭" & "  " & Mid(RaceInfo.HassoTime, 1, 2) & ":" & Mid(RaceInfo.HassoTime, 3, 4) & " 　　" & RaceInfo.RaceInfo.Hondai
-                                        bamei = bamei + 1
+                                        strRace(racecount) = RaceInfo.id.Year + RaceInfo.id.MonthDay + Mid(RaceInfo.HassoTime, 1, 2) + Mid(RaceInfo.HassoTime, 3, 4) & RaceInfo.id.Year & RaceInfo.id.MonthDay & " " & objCodeConv.GetCodeName("2001", RaceInfo.id.JyoCD, "3") & "(" & RaceInfo.id.JyoCD & ")" & " " & RaceInfo.id.Kaiji & "回" & " " & RaceInfo.id.Nichiji & "日" & " " & RaceInfo.id.RaceNum & "R" & "  " & RaceInfo.Kyori & "m" & "  " & RaceInfo.TorokuTosu & "頭" & "  " & Mid(RaceInfo.HassoTime, 1, 2) & ":" & Mid(RaceInfo.HassoTime, 3, 4) & " 　　" & RaceInfo.RaceInfo.Hondai
+                                        racecount = racecount + 1
                                     Case "SE"
                                         '馬名
                                         Bameiinfo.SetData(strBuff)
@@ -172,9 +172,9 @@ Partial Public Class frmMain
                                         ' The first 12 characters of each entry must equal the
                                         ' strmykeyID that btnGetRace_Click builds, and the horse
                                         ' name starts at character 13.
-                                        strBameibuff(RaceInfocount) = Val(Mid(strBuff, 12, 10)) & Mid(strBuff, 26, 2) & Bameiinfo.Bamei
+                                        strBameibuff(bameicount) = Val(Mid(strBuff, 12, 10)) & Mid(strBuff, 26, 2) & Bameiinfo.Bamei
 
-                                        RaceInfocount = RaceInfocount + 1
+                                        bameicount = bameicount + 1
 
                                     Case Else
                                         ' Record types other than RA and SE go to JVSkip.
@@ -195,7 +195,7 @@ Partial Public Class frmMain
             ' Sorting on the key prefix lists races by date and post time, whatever order JVRead
             ' returns them in.
             Array.Sort(strRace)
-            For j = 0 To bamei - 1
+            For j = 0 To racecount - 1
                 lstRace.Items.Add(Mid(strRace(j), 13, 100))
             Next j
 
@@ -265,28 +265,28 @@ Partial Public Class frmMain
         Dim icount As Integer = 1
         Dim ycount As Integer
         Dim xcount As Integer
-        Dim ntorikesi As Integer
-        Dim strmyplace As Integer
+        Dim intWakunum As Integer
+        Dim kyori As Integer
         Dim retval As Long
         Dim IRai As Integer = 1
-        Dim output As Integer = 0
-        Dim bameiInput As Integer = 0
-        Dim clcTanshop(28) As Single
-        Dim invstep2 As Single = 0
-        Dim clcKiken(28) As Single
-        Dim invstep1 As Single
-        Dim TanUmaban As Integer
+        Dim errflg As Integer = 0
+        Dim odsMesgskip As Integer = 0
+        Dim odsTanbuff(28) As Single
+        Dim odsSanrentansum As Single = 0
+        Dim miningData(28) As Single
+        Dim odsTansum As Single
+        Dim torikesitosu As Integer
         Dim nsort(28) As Integer
         Dim dup(28) As Single
         Dim dupF(28) As Single
         Dim dupUm(28) As Single
         Dim dupWK(28) As Single
-        Dim list(28) As Integer
-        Dim maxProb(9) As Integer
+        Dim torikesiflag(28) As Integer
+        Dim wakukesiflag(9) As Integer
         Dim ocp1(28) As Single 'Shopの数値
         Dim ocp2(28) As Single 'Shopの数値
         Dim ocp3(28) As Single 'Shop
-        Dim odds(28) As Single  '複勝オッズ
+        Dim miningSpeed(28) As Single  'マイニング予想速度
         Dim ocf(28) As Single
         Dim pf(28) As Single
         Dim pum(28) As Single
@@ -296,14 +296,14 @@ Partial Public Class frmMain
         Dim ptp(28, 28) As Single
         Dim pp(28, 28, 28) As Single
         Dim ppF(28, 28, 28) As Single
-        Dim sort(29) As Integer
+        Dim sortIndex(29) As Integer
         Dim strandagai(28) As String
-        Dim spoint As Integer
+        Dim wakukesisu As Integer
 
-        Dim strmyID As String
-        Dim strmykeyID As String
-        Dim strmydateY As Integer
-        Dim strmydateM As Integer
+        Dim strRaceday As String
+        Dim strRacekey As String
+        Dim intJyo As Integer
+        Dim intRace As Integer
 
         If lstRace.SelectedIndex = -1 Then
             MsgBox("予想するレースを選択してください")
@@ -312,13 +312,13 @@ Partial Public Class frmMain
             Cursor.Current = Cursors.WaitCursor
             ' These offsets follow the list text built in frmMain_Load after its 12-character sort
             ' prefix is removed.
-            strmyID = Mid(lstRace.SelectedItem, 1, 8)
-            strmykeyID = Mid(lstRace.SelectedItem, 1, 8) & Mid(lstRace.SelectedItem, 13, 2) & Mid(lstRace.SelectedItem, 25, 2)
+            strRaceday = Mid(lstRace.SelectedItem, 1, 8)
+            strRacekey = Mid(lstRace.SelectedItem, 1, 8) & Mid(lstRace.SelectedItem, 13, 2) & Mid(lstRace.SelectedItem, 25, 2)
             ' With Option Strict Off these substrings convert to Integer implicitly; non-numeric
             ' text throws InvalidCastException.
-            strmydateY = Mid(strmykeyID, 9, 2)
-            strmydateM = Mid(strmykeyID, 11, 2)
-            strmyplace = Val(Mid(lstRace.SelectedItem, 30, 4))
+            intJyo = Mid(strRacekey, 9, 2)
+            intRace = Mid(strRacekey, 11, 2)
+            kyori = Val(Mid(lstRace.SelectedItem, 30, 4))
             HorseCount = Val(Mid(lstRace.SelectedItem, 37, 2))
 
             'スタートポイントの決定
@@ -327,7 +327,7 @@ Partial Public Class frmMain
             For icount = 1 To 1999
                 ' Names are stored from index 1 in read order, so strBamei(n) lines up with the
                 ' other 1-based per-horse arrays.
-                If Mid(strBameibuff(icount), 1, 12) = strmykeyID Then
+                If Mid(strBameibuff(icount), 1, 12) = strRacekey Then
                     strBamei(IRai) = Mid(strBameibuff(icount), 13, 20)
                     IRai = IRai + 1
                 End If
@@ -352,23 +352,23 @@ Partial Public Class frmMain
 
 
             '予想取得
-            odsget(strmykeyID, strmyID, clcTanshop, odsFukuhighbuff, odsFukulowbuff, odsWakurenbuff, odsUmarenbuff, odsWidehighbuff, odsWidelowbuff, odsUmatanbuff, odsSanrenpukubuff, odsSanrentanbuff, invstep1, bameiInput)
+            odsget(strRacekey, strRaceday, odsTanbuff, odsFukuhighbuff, odsFukulowbuff, odsWakurenbuff, odsUmarenbuff, odsWidehighbuff, odsWidelowbuff, odsUmatanbuff, odsSanrenpukubuff, odsSanrentanbuff, odsTansum, odsMesgskip)
 
             ' 単勝オッズ取得
-            DMget(strmyID, strmydateY, strmydateM, clcKiken, output)
+            DMget(strRaceday, intJyo, intRace, miningData, errflg)
             ' A failed fetch returns before the results, grids and print rows are refreshed.
-            If output = 1 Then
+            If errflg = 1 Then
                 MsgBox("データが取得できませんでした")
                 btnGetRace.Enabled = True
                 Exit Sub
             End If
 
             '結果取得
-            HRget(strmyID, strmydateY, strmydateM, HRTanUmabanbuff, HRFukuUmabanbuff, HRWakurenUmabanbuff, HRUmarenUmabanbuff, HRWideUmabanbuff, HRUmatanUmabanbuff, HRSanrenpukuUmabanbuff, HRSanrentanUmabanbuff, HRtanpaybuff, HRfukupaybuff, HRWakurenpaybuff, HRUmarenpaybuff, HRWidepaybuff, HRUmatanpaybuff, HRSanrenpukupaybuff, HRSanrentanpaybuff)
+            HRget(strRaceday, intJyo, intRace, HRTanUmabanbuff, HRFukuUmabanbuff, HRWakurenUmabanbuff, HRUmarenUmabanbuff, HRWideUmabanbuff, HRUmatanUmabanbuff, HRSanrenpukuUmabanbuff, HRSanrentanUmabanbuff, HRtanpaybuff, HRfukupaybuff, HRWakurenpaybuff, HRUmarenpaybuff, HRWidepaybuff, HRUmatanpaybuff, HRSanrenpukupaybuff, HRSanrentanpaybuff)
 
-            module_torikesiZenhan(ntorikesi, TanUmaban, list, spoint, maxProb, invstep1, clcTanshop, odsFukulowbuff, odsFukuhighbuff, odsWakurenbuff, odsUmarenbuff, odsWidehighbuff, odsWidelowbuff, odsUmatanbuff, odsSanrenpukubuff, odsSanrentanbuff, clcKiken)
+            module_torikesiZenhan(intWakunum, torikesitosu, torikesiflag, wakukesisu, wakukesiflag, odsTansum, odsTanbuff, odsFukulowbuff, odsFukuhighbuff, odsWakurenbuff, odsUmarenbuff, odsWidehighbuff, odsWidelowbuff, odsUmatanbuff, odsSanrenpukubuff, odsSanrentanbuff, miningData)
 
-            dup = module_calcSijirituTan(clcTanshop, dup)
+            dup = module_calcSijirituTan(odsTanbuff, dup)
             dupF = module_calcSijirituFuku(HorseCount, odsFukuhighbuff)
             dupUm = module_calcSijirituUmatan(odsUmatanbuff, dupUm)
             dupWK = module_calcSijirituSanrentan(odsSanrentanbuff, dupWK)
@@ -379,26 +379,26 @@ Partial Public Class frmMain
 
             ' sortingback gets the same sort array that sorting fills, so these four calls stay
             ' together and in this order.
-            sorting(HorseCount, clcKiken, sort)
-            TanshopMining(HorseCount, clcKiken, strmyplace, odds, ocf) '単勝・複勝オッズに変換
-            sortingback(HorseCount, ocf, sort)
-            sortingback(HorseCount, clcKiken, sort)
+            sorting(HorseCount, miningData, sortIndex)
+            TanshopMining(HorseCount, miningData, kyori, miningSpeed, ocf) '単勝・複勝オッズに変換
+            sortingback(HorseCount, ocf, sortIndex)
+            sortingback(HorseCount, miningData, sortIndex)
 
-            pf = module_clcTanshop(invstep1, invstep2, ocp1, ocp2, ocp3, ocf)
+            pf = module_clcTanshop(odsTansum, odsSanrentansum, ocp1, ocp2, ocp3, ocf)
 
 
             '複勝の2着々度、3着確度
             pum = module_simplecalcFuku(HorseCount, pf, pum, ppF)
-            pwk = module_simplecalcWakuren(HorseCount, TanUmaban, list, pf, pwk)
+            pwk = module_simplecalcWakuren(HorseCount, torikesitosu, torikesiflag, pf, pwk)
             ptm = module_simplecalcUmaren(HorseCount, pf, ptm)
             pwide = module_simplecalcWide(HorseCount, ppF, pwide)
             ptp = module_simplecalcUmatan(HorseCount, pf, ptp)
             pp = module_simplecalcSanrenpuku(HorseCount, ppF, pp)
 
 
-            ' Expectations are computed only when odsget leaves invstep1 above 0.01. Otherwise
-            ' they keep the zeros from the reset loop.
-            If invstep1 > 0.01 Then
+            ' Expectations are computed only when module_torikesiZenhan leaves odsTansum above
+            ' 0.01. Otherwise they keep the zeros from the reset loop.
+            If odsTansum > 0.01 Then
 
                 ' Races with fewer than 8 runners use the simple place formula from the odds
                 ' range. Larger fields use dupF and ppF.
@@ -415,14 +415,14 @@ Partial Public Class frmMain
                 clcExpectationSanrenpuku = module_clcExpectationSanrenpuku(pp, odsSanrenpukubuff, clcExpectationSanrenpuku)
                 clcExpectationSanrentan = module_clcExpectationSanrentan(ppF, odsSanrentanbuff, clcExpectationSanrentan)
             End If
-            module_torikesiKohan(ntorikesi, TanUmaban, list, spoint, maxProb, invstep1, clcTanshop, odsFukulowbuff, odsFukuhighbuff, odsWakurenbuff, odsUmarenbuff, odsWidehighbuff, odsWidelowbuff, odsUmatanbuff, odsSanrenpukubuff, odsSanrentanbuff, clcKiken, ocp1, ocp2, pf, pum, clcExpectationFuku, clcExpectationWakuren, clcExpectationUmaren, clcExpectationWide, clcExpectationUmatan, clcExpectationSanrenpuku, clcExpectationSanrentan)
+            module_torikesiKohan(intWakunum, torikesitosu, torikesiflag, wakukesisu, wakukesiflag, odsTansum, odsTanbuff, odsFukulowbuff, odsFukuhighbuff, odsWakurenbuff, odsUmarenbuff, odsWidehighbuff, odsWidelowbuff, odsUmatanbuff, odsSanrenpukubuff, odsSanrentanbuff, miningData, ocp1, ocp2, pf, pum, clcExpectationFuku, clcExpectationWakuren, clcExpectationUmaren, clcExpectationWide, clcExpectationUmatan, clcExpectationSanrenpuku, clcExpectationSanrentan)
 
             '''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
             'ここで期待度係数/新近似PDFの直接合成により期待値を補正する
             '''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
-            If invstep1 > 0.01 Then
+            If odsTansum > 0.01 Then
 
-                clcExpectationFuku = module_clcExpectationFukuImprove(ocp1, ocp2, ocf, clcTanshop, pum, clcExpectationFuku)
+                clcExpectationFuku = module_clcExpectationFukuImprove(ocp1, ocp2, ocf, odsTanbuff, pum, clcExpectationFuku)
 
                 clcExpectationWakuren = module_clcExpectation_2A_Improve(HorseCount, ocp1, ocp2, ocf, odsWakurenbuff, clcExpectationWakuren)
                 clcExpectationUmaren = module_clcExpectation_2B_Improve(ocp1, ocp2, ocf, odsUmarenbuff, clcExpectationUmaren)
@@ -446,7 +446,7 @@ Partial Public Class frmMain
             clcExpectationFuku,     '複勝の期待値
             HRfukupaybuff,          '複勝の払い戻し
             strBamei,               '馬名
-            clcTanshop,             '単勝オッズ
+            odsTanbuff,             '単勝オッズ
             odsFukulowbuff,         '複勝オッズ下限
             odsFukuhighbuff,        '複勝オッズ上限
             pf,                     '単勝効率化勝率
@@ -508,7 +508,7 @@ Partial Public Class frmMain
                 prnString(icount, 1) = "|" & Format(nsort(icount), "##")
                 prnString(icount, 2) = "|" & Format(icount, "##")
                 prnString(icount, 3) = "|" & strBamei(icount)
-                prnString(icount, 4) = "|" & Format(clcTanshop(icount), "###.0")
+                prnString(icount, 4) = "|" & Format(odsTanbuff(icount), "###.0")
                 prnString(icount, 5) = "|" & Format(odsFukulowbuff(icount), "###.0") & "-" & Format(odsFukuhighbuff(icount), "###.0")
                 prnString(icount, 6) = "|" & Format(pf(icount), "0.0000")
                 prnString(icount, 7) = "|" & Format(pum(icount), "0.0000")
