@@ -492,12 +492,10 @@ Partial Public Class frmMain
 		Dim uintnu As Integer
 		Dim kai As Single
 		Dim pdfnu() As Single
-		Dim sumsheelp As Single
 		nu = 8
 		pdfnu = New Single(2000) {}
 		
 		Dim theta1max As Single
-		sumsheelp = 0
 		
 		invstep = 100 'インターバル
 		For u = 1 To 4000  '正規分布と母関数の設定
@@ -545,7 +543,6 @@ Partial Public Class frmMain
 		For i = 1 To Hnum '1mあたりのメートル数　>2000とか<-2000になると正規分布がゼロになる）1で割るとその走者が到着するのに要する秒数
 			' A horse 0.5 m/s faster than horse 1 shifts by 4 units, which is 400 grid cells.
 			thetadash(i) = thetadash(i) * nu
-			DMspeed(i) = DMspeed(i)
 		Next 
 		
 		For i = 1 To Hnum '読み込む馬の数だけ
@@ -575,7 +572,6 @@ Partial Public Class frmMain
 				kai = 1
 			Next 
 			clcTanshop(i) = pdfnu(i)
-			sumsheelp = sumsheelp + pdfnu(i)
 			
 		Next 
 	End Sub
