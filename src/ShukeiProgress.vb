@@ -64,7 +64,7 @@ Public Class ShukeiProgress
     Private Sub ShukeiProgress_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
         Dim prgcount As Integer = 1
         Dim intWakunum As Integer
-        Dim writer As Integer
+        Dim i As Integer
         Dim kyori As Integer
         Dim errflg As Integer = 0
         Dim odsMesgskip As Integer = 1
@@ -179,16 +179,16 @@ Public Class ShukeiProgress
 
             ' The three-horse expectation arrays run only from 0 to 19. This loop, and the tallies
             ' later, need HorseCount to be 19 or less.
-            For writer = 1 To HorseCount
-                clcExpectationFuku(writer) = 0
-                For wtr = 1 To HorseCount
-                    clcExpectationWakuren(writer, wtr) = 0
-                    clcExpectationUmaren(writer, wtr) = 0
-                    clcExpectationWide(writer, wtr) = 0
-                    clcExpectationUmatan(writer, wtr) = 0
-                    For ss = 1 To HorseCount
-                        clcExpectationSanrenpuku(wtr, ss, writer) = 0
-                        clcExpectationSanrentan(writer, wtr, ss) = 0
+            For i = 1 To HorseCount
+                clcExpectationFuku(i) = 0
+                For j = 1 To HorseCount
+                    clcExpectationWakuren(i, j) = 0
+                    clcExpectationUmaren(i, j) = 0
+                    clcExpectationWide(i, j) = 0
+                    clcExpectationUmatan(i, j) = 0
+                    For k = 1 To HorseCount
+                        clcExpectationSanrenpuku(j, k, i) = 0
+                        clcExpectationSanrentan(i, j, k) = 0
                     Next
                 Next
             Next
@@ -196,32 +196,32 @@ Public Class ShukeiProgress
             ' This always clears 1 to 18, whatever HorseCount is, so a smaller field does not
             ' inherit values from a larger previous race. The payout arrays get the string "0",
             ' which CDbl in the band tallies can parse for combinations that paid nothing.
-            For writer = 1 To 18
-                oddsTan(writer) = 0
-                oddshighFuku(writer) = 0
-                oddslowFuku(writer) = 0
-                kakurituByTan(writer) = 0
-                kakurituByUmatan(writer) = 0
-                kakurituBySanrentan(writer) = 0
-                kakurituByMining(writer) = 0
+            For i = 1 To 18
+                oddsTan(i) = 0
+                oddshighFuku(i) = 0
+                oddslowFuku(i) = 0
+                kakurituByTan(i) = 0
+                kakurituByUmatan(i) = 0
+                kakurituBySanrentan(i) = 0
+                kakurituByMining(i) = 0
                 ' Assigning 0 to a String element stores the text "0".
-                haraiTan(writer) = 0
-                haraiFuku(writer) = 0
-                clcExpectationFuku(writer) = 0
-                For wtr = 1 To 18
-                    kakurituWakuren(wtr, writer) = 0
-                    kakurituUmaren(wtr, writer) = 0
-                    kakurituWide(wtr, writer) = 0
-                    kakurituUmatan(wtr, writer) = 0
-                    haraiWakuren(wtr, writer) = 0
-                    haraiUmaren(wtr, writer) = 0
-                    haraiWide(wtr, writer) = 0
-                    haraiUmatan(wtr, writer) = 0
-                    For ss = 1 To 18
-                        kakurituSanrenpuku(wtr, writer, ss) = 0
-                        kakurituSanrentan(wtr, writer, ss) = 0
-                        haraiSanrenpuku(wtr, writer, ss) = 0
-                        haraiSanrentan(wtr, writer, ss) = 0
+                haraiTan(i) = 0
+                haraiFuku(i) = 0
+                clcExpectationFuku(i) = 0
+                For j = 1 To 18
+                    kakurituWakuren(j, i) = 0
+                    kakurituUmaren(j, i) = 0
+                    kakurituWide(j, i) = 0
+                    kakurituUmatan(j, i) = 0
+                    haraiWakuren(j, i) = 0
+                    haraiUmaren(j, i) = 0
+                    haraiWide(j, i) = 0
+                    haraiUmatan(j, i) = 0
+                    For k = 1 To 18
+                        kakurituSanrenpuku(j, i, k) = 0
+                        kakurituSanrentan(j, i, k) = 0
+                        haraiSanrenpuku(j, i, k) = 0
+                        haraiSanrentan(j, i, k) = 0
                     Next
                 Next
             Next
@@ -299,20 +299,20 @@ Public Class ShukeiProgress
                 clcExpectationSanrentan = module_clcExpectation_3_Improve(kakurituByTan, kakurituByUmatan, kakurituByMining, odsSanrentanbuff, clcExpectationSanrentan)
                 ' Indices above HorseCount are zero from the reset, so summing a fixed 1 to 18
                 ' adds nothing for absent horses.
-                For writer = 1 To 18
-                    clcExpectationFukusum += clcExpectationFuku(writer)
+                For i = 1 To 18
+                    clcExpectationFukusum += clcExpectationFuku(i)
                 Next
             End If
             ' The file is reopened and closed for every row. Another program holding the file open
             ' makes the Append fail partway through a race.
-            For writer = 1 To HorseCount
+            For i = 1 To HorseCount
                 filestream = New IO.StreamWriter( _
                             New IO.FileStream(oFilename, IO.FileMode.Append), _
                             System.Text.Encoding.GetEncoding("Shift_jis"))
                 ' The race columns are copied from the same fixed positions of the list item.
                 ' Distance takes six characters here, against the four used to fill kyori.
-                filestream.Write(Mid(frmMain.lstRace.Items(prgcount), 1, 8) & "," & Mid(frmMain.lstRace.Items(prgcount), 9, 3) & ", " & Mid(frmMain.lstRace.Items(prgcount), 25, 3) & ", " & Mid(frmMain.lstRace.Items(prgcount), 30, 6) & "," & Mid(frmMain.lstRace.Items(prgcount), 37, 2) & ", " & writer & ", " & oddsTan(writer) & ", " & oddshighFuku(writer) & ", " & oddslowFuku(writer) & "," & _
-                    miningSpeed(writer) & "," & kakurituByTan(writer) & ", " & kakurituByUmatan(writer) & ", " & kakurituBySanrentan(writer) & ", " & kakurituByMining(writer) & ", " & kakurituTan(writer) & ", " & haraiTan(writer) & ", " & kakurituFuku(writer) & ", " & haraiFuku(writer) & ", " & clcExpectationFuku(writer) & vbCrLf)
+                filestream.Write(Mid(frmMain.lstRace.Items(prgcount), 1, 8) & "," & Mid(frmMain.lstRace.Items(prgcount), 9, 3) & ", " & Mid(frmMain.lstRace.Items(prgcount), 25, 3) & ", " & Mid(frmMain.lstRace.Items(prgcount), 30, 6) & "," & Mid(frmMain.lstRace.Items(prgcount), 37, 2) & ", " & i & ", " & oddsTan(i) & ", " & oddshighFuku(i) & ", " & oddslowFuku(i) & "," & _
+                    miningSpeed(i) & "," & kakurituByTan(i) & ", " & kakurituByUmatan(i) & ", " & kakurituBySanrentan(i) & ", " & kakurituByMining(i) & ", " & kakurituTan(i) & ", " & haraiTan(i) & ", " & kakurituFuku(i) & ", " & haraiFuku(i) & ", " & clcExpectationFuku(i) & vbCrLf)
 
                 filestream.Close()
             Next
@@ -334,15 +334,15 @@ Public Class ShukeiProgress
         ' Double, so an empty band gives NaN instead of an exception. NaN fails both colour tests,
         ' stays black, and prints as NaN.
         If frmMain.RunMode <> 1 Then
-            For writer = 1 To 5
-                color(writer) = "#000000"
+            For i = 1 To 5
+                color(i) = "#000000"
                 ' Above 100% is blue and below 65% is red. The red test runs second, but the two
                 ' ranges cannot overlap.
-                If ZennumHRFuku(writer) / NumHRFuku(writer) > 100 Then
-                    color(writer) = "#0000FF"
+                If ZennumHRFuku(i) / NumHRFuku(i) > 100 Then
+                    color(i) = "#0000FF"
                 End If
-                If ZennumHRFuku(writer) / NumHRFuku(writer) < 65 Then
-                    color(writer) = "#FF0000"
+                If ZennumHRFuku(i) / NumHRFuku(i) < 65 Then
+                    color(i) = "#FF0000"
                 End If
             Next
             ' Bands 5 down to 1 are shown as percentages, and band 0 only as a count.
@@ -354,13 +354,13 @@ Public Class ShukeiProgress
              vbTab & "<td><span class=""style7""><font color=""" & color(1) & """>" & (ZennumHRFuku(1) / NumHRFuku(1)).ToString("###.0") & "%</font></span>/" & NumHRFuku(1).ToString & "頭</td>" & vbCrLf & _
              vbTab & "<td width=""65"">" & NumHRFuku(0).ToString & "頭</td>" & vbCrLf & vbTab & "</tr>"
 
-            For writer = 1 To 5
-                color(writer) = "#000000"
-                If ZennumHRWakuren(writer) / NumHRWakuren(writer) > 100 Then
-                    color(writer) = "#0000FF"
+            For i = 1 To 5
+                color(i) = "#000000"
+                If ZennumHRWakuren(i) / NumHRWakuren(i) > 100 Then
+                    color(i) = "#0000FF"
                 End If
-                If ZennumHRWakuren(writer) / NumHRWakuren(writer) < 65 Then
-                    color(writer) = "#FF0000"
+                If ZennumHRWakuren(i) / NumHRWakuren(i) < 65 Then
+                    color(i) = "#FF0000"
                 End If
             Next
             resulthtml = resulthtml & vbTab & "<tr>" & vbCrLf & vbTab & "<td bordercolor=""#99FF33"" bgcolor=""#FFFF99"">1/5,6</td>" & vbCrLf & _
@@ -371,13 +371,13 @@ Public Class ShukeiProgress
              vbTab & "<td><span class=""style7""><font color=""" & color(1) & """>" & (ZennumHRWakuren(1) / NumHRWakuren(1)).ToString("###.0") & "%</font></span>/" & NumHRWakuren(1).ToString & "頭</td>" & vbCrLf & _
              vbTab & "<td width=""65"">" & NumHRWakuren(0).ToString & "頭</td>" & vbCrLf & vbTab & "</tr>"
 
-            For writer = 1 To 5
-                color(writer) = "#000000"
-                If ZennumHRUmaren(writer) / NumHRUmaren(writer) > 100 Then
-                    color(writer) = "#0000FF"
+            For i = 1 To 5
+                color(i) = "#000000"
+                If ZennumHRUmaren(i) / NumHRUmaren(i) > 100 Then
+                    color(i) = "#0000FF"
                 End If
-                If ZennumHRUmaren(writer) / NumHRUmaren(writer) < 65 Then
-                    color(writer) = "#FF0000"
+                If ZennumHRUmaren(i) / NumHRUmaren(i) < 65 Then
+                    color(i) = "#FF0000"
                 End If
             Next
             resulthtml = resulthtml & vbTab & "<tr>" & vbCrLf & vbTab & "<td bordercolor=""#99FF33"" bgcolor=""#FFFF99"">1/5,6</td>" & vbCrLf & _
@@ -388,13 +388,13 @@ Public Class ShukeiProgress
              vbTab & "<td><span class=""style7""><font color=""" & color(1) & """>" & (ZennumHRUmaren(1) / NumHRUmaren(1)).ToString("###.0") & "%</font></span>/" & NumHRUmaren(1).ToString & "頭</td>" & vbCrLf & _
              vbTab & "<td width=""65"">" & NumHRUmaren(0).ToString & "頭</td>" & vbCrLf & vbTab & "</tr>"
 
-            For writer = 1 To 5
-                color(writer) = "#000000"
-                If ZennumHRWide(writer) / NumHRWide(writer) > 100 Then
-                    color(writer) = "#0000FF"
+            For i = 1 To 5
+                color(i) = "#000000"
+                If ZennumHRWide(i) / NumHRWide(i) > 100 Then
+                    color(i) = "#0000FF"
                 End If
-                If ZennumHRWide(writer) / NumHRWide(writer) < 65 Then
-                    color(writer) = "#FF0000"
+                If ZennumHRWide(i) / NumHRWide(i) < 65 Then
+                    color(i) = "#FF0000"
                 End If
             Next
             resulthtml = resulthtml & vbTab & "<tr>" & vbCrLf & vbTab & "<td bordercolor=""#99FF33"" bgcolor=""#FFFF99"">1/5,6</td>" & vbCrLf & _
@@ -405,13 +405,13 @@ Public Class ShukeiProgress
              vbTab & "<td><span class=""style7""><font color=""" & color(1) & """>" & (ZennumHRWide(1) / NumHRWide(1)).ToString("###.0") & "%</font></span>/" & NumHRWide(1).ToString & "頭</td>" & vbCrLf & _
              vbTab & "<td width=""65"">" & NumHRWide(0).ToString & "頭</td>" & vbCrLf & vbTab & "</tr>"
 
-            For writer = 1 To 5
-                color(writer) = "#000000"
-                If ZennumHRUmatan(writer) / NumHRUmatan(writer) > 100 Then
-                    color(writer) = "#0000FF"
+            For i = 1 To 5
+                color(i) = "#000000"
+                If ZennumHRUmatan(i) / NumHRUmatan(i) > 100 Then
+                    color(i) = "#0000FF"
                 End If
-                If ZennumHRUmatan(writer) / NumHRUmatan(writer) < 65 Then
-                    color(writer) = "#FF0000"
+                If ZennumHRUmatan(i) / NumHRUmatan(i) < 65 Then
+                    color(i) = "#FF0000"
                 End If
             Next
             resulthtml = resulthtml & vbTab & "<tr>" & vbCrLf & vbTab & "<td bordercolor=""#99FF33"" bgcolor=""#FFFF99"">1/5,6</td>" & vbCrLf & _
@@ -422,13 +422,13 @@ Public Class ShukeiProgress
              vbTab & "<td><span class=""style7""><font color=""" & color(1) & """>" & (ZennumHRUmatan(1) / NumHRUmatan(1)).ToString("###.0") & "%</font></span>/" & NumHRUmatan(1).ToString & "頭</td>" & vbCrLf & _
              vbTab & "<td width=""65"">" & NumHRUmatan(0).ToString & "頭</td>" & vbCrLf & vbTab & "</tr>"
 
-            For writer = 1 To 5
-                color(writer) = "#000000"
-                If ZennumHRSanrenpuku(writer) / NumHRSanrenpuku(writer) > 100 Then
-                    color(writer) = "#0000FF"
+            For i = 1 To 5
+                color(i) = "#000000"
+                If ZennumHRSanrenpuku(i) / NumHRSanrenpuku(i) > 100 Then
+                    color(i) = "#0000FF"
                 End If
-                If ZennumHRSanrenpuku(writer) / NumHRSanrenpuku(writer) < 65 Then
-                    color(writer) = "#FF0000"
+                If ZennumHRSanrenpuku(i) / NumHRSanrenpuku(i) < 65 Then
+                    color(i) = "#FF0000"
                 End If
             Next
             resulthtml = resulthtml & vbTab & "<tr>" & vbCrLf & vbTab & "<td bordercolor=""#99FF33"" bgcolor=""#FFFF99"">1/5,6</td>" & vbCrLf & _
@@ -439,13 +439,13 @@ Public Class ShukeiProgress
              vbTab & "<td><span class=""style7""><font color=""" & color(1) & """>" & (ZennumHRSanrenpuku(1) / NumHRSanrenpuku(1)).ToString("###.0") & "%</font></span>/" & NumHRSanrenpuku(1).ToString & "頭</td>" & vbCrLf & _
              vbTab & "<td width=""65"">" & NumHRSanrenpuku(0).ToString & "頭</td>" & vbCrLf & vbTab & "</tr>"
 
-            For writer = 1 To 5
-                color(writer) = "#000000"
-                If ZennumHRSanrentan(writer) / NumHRSanrentan(writer) > 100 Then
-                    color(writer) = "#0000FF"
+            For i = 1 To 5
+                color(i) = "#000000"
+                If ZennumHRSanrentan(i) / NumHRSanrentan(i) > 100 Then
+                    color(i) = "#0000FF"
                 End If
-                If ZennumHRSanrentan(writer) / NumHRSanrentan(writer) < 65 Then
-                    color(writer) = "#FF0000"
+                If ZennumHRSanrentan(i) / NumHRSanrentan(i) < 65 Then
+                    color(i) = "#FF0000"
                 End If
             Next
             resulthtml = resulthtml & vbTab & "<tr>" & vbCrLf & vbTab & "<td bordercolor=""#99FF33"" bgcolor=""#FFFF99"">1/5,6</td>" & vbCrLf & _
@@ -489,27 +489,27 @@ Public Class ShukeiProgress
     ''' index from 1 to HorseCount.
     ''' </summary>
     Private Sub HRNumCount_1D(ByRef clcExpectation() As Single, ByRef HRpay() As String, ByRef NumResult() As Integer, ByRef HRResult() As Integer)
-        For writer = 1 To HorseCount
-            If clcExpectation(writer) > 1 Then
+        For i = 1 To HorseCount
+            If clcExpectation(i) > 1 Then
                 NumResult(5) = NumResult(5) + 1
                 ' HRResult is Integer, so any fractional payout is rounded when stored.
-                HRResult(5) = HRResult(5) + CDbl(HRpay(writer))
-            ElseIf clcExpectation(writer) > 0.8 Then
+                HRResult(5) = HRResult(5) + CDbl(HRpay(i))
+            ElseIf clcExpectation(i) > 0.8 Then
                 NumResult(4) = NumResult(4) + 1
-                HRResult(4) = HRResult(4) + CDbl(HRpay(writer))
-            ElseIf clcExpectation(writer) > 0.6 Then
+                HRResult(4) = HRResult(4) + CDbl(HRpay(i))
+            ElseIf clcExpectation(i) > 0.6 Then
                 NumResult(3) = NumResult(3) + 1
-                HRResult(3) = HRResult(3) + CDbl(HRpay(writer))
-            ElseIf clcExpectation(writer) > 0.4 Then
+                HRResult(3) = HRResult(3) + CDbl(HRpay(i))
+            ElseIf clcExpectation(i) > 0.4 Then
                 NumResult(2) = NumResult(2) + 1
-                HRResult(2) = HRResult(2) + CDbl(HRpay(writer))
+                HRResult(2) = HRResult(2) + CDbl(HRpay(i))
             Else
-                If clcExpectation(writer) = 0 Then
+                If clcExpectation(i) = 0 Then
                     NumResult(0) = NumResult(0) + 1
-                    HRResult(0) = HRResult(0) + CDbl(HRpay(writer))
+                    HRResult(0) = HRResult(0) + CDbl(HRpay(i))
                 Else
                     NumResult(1) = NumResult(1) + 1
-                    HRResult(1) = HRResult(1) + CDbl(HRpay(writer))
+                    HRResult(1) = HRResult(1) + CDbl(HRpay(i))
                 End If
             End If
         Next
@@ -519,27 +519,27 @@ Public Class ShukeiProgress
     ''' including (i, i) and both (i, j) and (j, i).
     ''' </summary>
     Private Sub HRNumCount_2D(ByRef clcExpectation(,) As Single, ByRef HRpay(,) As String, ByRef NumResult() As Integer, ByRef HRResult() As Integer)
-        For writer1 = 1 To HorseCount
-            For writer2 = 1 To HorseCount
-                If clcExpectation(writer1, writer2) > 1 Then
+        For i = 1 To HorseCount
+            For j = 1 To HorseCount
+                If clcExpectation(i, j) > 1 Then
                     NumResult(5) = NumResult(5) + 1
-                    HRResult(5) = HRResult(5) + CDbl(HRpay(writer1, writer2))
-                ElseIf clcExpectation(writer1, writer2) > 0.8 Then
+                    HRResult(5) = HRResult(5) + CDbl(HRpay(i, j))
+                ElseIf clcExpectation(i, j) > 0.8 Then
                     NumResult(4) = NumResult(4) + 1
-                    HRResult(4) = HRResult(4) + CDbl(HRpay(writer1, writer2))
-                ElseIf clcExpectation(writer1, writer2) > 0.6 Then
+                    HRResult(4) = HRResult(4) + CDbl(HRpay(i, j))
+                ElseIf clcExpectation(i, j) > 0.6 Then
                     NumResult(3) = NumResult(3) + 1
-                    HRResult(3) = HRResult(3) + CDbl(HRpay(writer1, writer2))
-                ElseIf clcExpectation(writer1, writer2) > 0.4 Then
+                    HRResult(3) = HRResult(3) + CDbl(HRpay(i, j))
+                ElseIf clcExpectation(i, j) > 0.4 Then
                     NumResult(2) = NumResult(2) + 1
-                    HRResult(2) = HRResult(2) + CDbl(HRpay(writer1, writer2))
+                    HRResult(2) = HRResult(2) + CDbl(HRpay(i, j))
                 Else
-                    If clcExpectation(writer1, writer2) = 0 Then
+                    If clcExpectation(i, j) = 0 Then
                         NumResult(0) = NumResult(0) + 1
-                        HRResult(0) = HRResult(0) + CDbl(HRpay(writer1, writer2))
+                        HRResult(0) = HRResult(0) + CDbl(HRpay(i, j))
                     Else
                         NumResult(1) = NumResult(1) + 1
-                        HRResult(1) = HRResult(1) + CDbl(HRpay(writer1, writer2))
+                        HRResult(1) = HRResult(1) + CDbl(HRpay(i, j))
                     End If
                 End If
             Next
@@ -550,28 +550,28 @@ Public Class ShukeiProgress
     ''' the arrays must hold at least HorseCount+1 per dimension.
     ''' </summary>
     Private Sub HRNumCount_3D(ByRef clcExpectation(,,) As Single, ByRef HRpay(,,) As String, ByRef NumResult() As Integer, ByRef HRResult() As Integer)
-        For writer1 = 1 To HorseCount
-            For writer2 = 1 To HorseCount
-                For writer3 = 1 To HorseCount
-                    If clcExpectation(writer1, writer2, writer3) > 1 Then
+        For i = 1 To HorseCount
+            For j = 1 To HorseCount
+                For k = 1 To HorseCount
+                    If clcExpectation(i, j, k) > 1 Then
                         NumResult(5) = NumResult(5) + 1
-                        HRResult(5) = HRResult(5) + CDbl(HRpay(writer1, writer2, writer3))
-                    ElseIf clcExpectation(writer1, writer2, writer3) > 0.8 Then
+                        HRResult(5) = HRResult(5) + CDbl(HRpay(i, j, k))
+                    ElseIf clcExpectation(i, j, k) > 0.8 Then
                         NumResult(4) = NumResult(4) + 1
-                        HRResult(4) = HRResult(4) + CDbl(HRpay(writer1, writer2, writer3))
-                    ElseIf clcExpectation(writer1, writer2, writer3) > 0.6 Then
+                        HRResult(4) = HRResult(4) + CDbl(HRpay(i, j, k))
+                    ElseIf clcExpectation(i, j, k) > 0.6 Then
                         NumResult(3) = NumResult(3) + 1
-                        HRResult(3) = HRResult(3) + CDbl(HRpay(writer1, writer2, writer3))
-                    ElseIf clcExpectation(writer1, writer2, writer3) > 0.4 Then
+                        HRResult(3) = HRResult(3) + CDbl(HRpay(i, j, k))
+                    ElseIf clcExpectation(i, j, k) > 0.4 Then
                         NumResult(2) = NumResult(2) + 1
-                        HRResult(2) = HRResult(2) + CDbl(HRpay(writer1, writer2, writer3))
+                        HRResult(2) = HRResult(2) + CDbl(HRpay(i, j, k))
                     Else
-                        If clcExpectation(writer1, writer2, writer3) = 0 Then
+                        If clcExpectation(i, j, k) = 0 Then
                             NumResult(0) = NumResult(0) + 1
-                            HRResult(0) = HRResult(0) + CDbl(HRpay(writer1, writer2, writer3))
+                            HRResult(0) = HRResult(0) + CDbl(HRpay(i, j, k))
                         Else
                             NumResult(1) = NumResult(1) + 1
-                            HRResult(1) = HRResult(1) + CDbl(HRpay(writer1, writer2, writer3))
+                            HRResult(1) = HRResult(1) + CDbl(HRpay(i, j, k))
                         End If
                     End If
                 Next
