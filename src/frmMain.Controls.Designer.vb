@@ -42,7 +42,7 @@ Partial Class frmMain
     Friend WithEvents AxJVLink1 As AxJVDTLabLib.AxJVLink
     Friend WithEvents SaveFileDialog1 As System.Windows.Forms.SaveFileDialog
     Friend WithEvents filenameTextBox As System.Windows.Forms.TextBox
-    Friend WithEvents SanrenpukuJikuuma As System.Windows.Forms.TabControl
+    Friend WithEvents tabBetTypes As System.Windows.Forms.TabControl
     Friend WithEvents 単勝複勝 As System.Windows.Forms.TabPage
     Friend WithEvents 枠連 As System.Windows.Forms.TabPage
     Friend WithEvents 馬連 As System.Windows.Forms.TabPage

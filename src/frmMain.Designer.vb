@@ -57,7 +57,7 @@ Partial Class frmMain
         Me.AxJVLink1 = New AxJVDTLabLib.AxJVLink()
         Me.SaveFileDialog1 = New System.Windows.Forms.SaveFileDialog()
         Me.filenameTextBox = New System.Windows.Forms.TextBox()
-        Me.SanrenpukuJikuuma = New System.Windows.Forms.TabControl()
+        Me.tabBetTypes = New System.Windows.Forms.TabControl()
         Me.単勝複勝 = New System.Windows.Forms.TabPage()
         Me.枠連 = New System.Windows.Forms.TabPage()
         Me.DataGridViewWakuren = New System.Windows.Forms.DataGridView()
@@ -90,7 +90,7 @@ Partial Class frmMain
         Me.MenuStrip1.SuspendLayout()
         CType(Me.DataGridView, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.AxJVLink1, System.ComponentModel.ISupportInitialize).BeginInit()
-        Me.SanrenpukuJikuuma.SuspendLayout()
+        Me.tabBetTypes.SuspendLayout()
         Me.単勝複勝.SuspendLayout()
         Me.枠連.SuspendLayout()
         CType(Me.DataGridViewWakuren, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -417,20 +417,20 @@ Partial Class frmMain
         Me.filenameTextBox.TabIndex = 36
         Me.filenameTextBox.Visible = False
         '
-        'SanrenpukuJikuuma
+        'tabBetTypes
         '
-        Me.SanrenpukuJikuuma.Controls.Add(Me.単勝複勝)
-        Me.SanrenpukuJikuuma.Controls.Add(Me.枠連)
-        Me.SanrenpukuJikuuma.Controls.Add(Me.馬連)
-        Me.SanrenpukuJikuuma.Controls.Add(Me.ワイド)
-        Me.SanrenpukuJikuuma.Controls.Add(Me.馬単)
-        Me.SanrenpukuJikuuma.Controls.Add(Me.三連複)
-        Me.SanrenpukuJikuuma.Controls.Add(Me.三連単)
-        Me.SanrenpukuJikuuma.Location = New System.Drawing.Point(28, 134)
-        Me.SanrenpukuJikuuma.Name = "SanrenpukuJikuuma"
-        Me.SanrenpukuJikuuma.SelectedIndex = 0
-        Me.SanrenpukuJikuuma.Size = New System.Drawing.Size(736, 390)
-        Me.SanrenpukuJikuuma.TabIndex = 37
+        Me.tabBetTypes.Controls.Add(Me.単勝複勝)
+        Me.tabBetTypes.Controls.Add(Me.枠連)
+        Me.tabBetTypes.Controls.Add(Me.馬連)
+        Me.tabBetTypes.Controls.Add(Me.ワイド)
+        Me.tabBetTypes.Controls.Add(Me.馬単)
+        Me.tabBetTypes.Controls.Add(Me.三連複)
+        Me.tabBetTypes.Controls.Add(Me.三連単)
+        Me.tabBetTypes.Location = New System.Drawing.Point(28, 134)
+        Me.tabBetTypes.Name = "tabBetTypes"
+        Me.tabBetTypes.SelectedIndex = 0
+        Me.tabBetTypes.Size = New System.Drawing.Size(736, 390)
+        Me.tabBetTypes.TabIndex = 37
         '
         '単勝複勝
         '
@@ -758,7 +758,7 @@ Partial Class frmMain
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(792, 536)
         Me.Controls.Add(Me.BtnAutobet)
-        Me.Controls.Add(Me.SanrenpukuJikuuma)
+        Me.Controls.Add(Me.tabBetTypes)
         Me.Controls.Add(Me.filenameTextBox)
         Me.Controls.Add(Me.AxJVLink1)
         Me.Controls.Add(Me.labelRacecount)
@@ -790,7 +790,7 @@ Partial Class frmMain
         Me.MenuStrip1.PerformLayout()
         CType(Me.DataGridView, System.ComponentModel.ISupportInitialize).EndInit()
         CType(Me.AxJVLink1, System.ComponentModel.ISupportInitialize).EndInit()
-        Me.SanrenpukuJikuuma.ResumeLayout(False)
+        Me.tabBetTypes.ResumeLayout(False)
         Me.単勝複勝.ResumeLayout(False)
         Me.枠連.ResumeLayout(False)
         CType(Me.DataGridViewWakuren, System.ComponentModel.ISupportInitialize).EndInit()

@@ -822,22 +822,22 @@ Module standardModule
     ''' the gate equals the horse number.
     ''' </summary>
     Public Function UmabanToWakuban(ByRef intHnum As Integer, ByRef k As Integer)
-        Dim Kaisou As Integer
+        Dim Wakuban As Integer
         If intHnum <= 8 Then
-            Kaisou = k
+            Wakuban = k
         ElseIf intHnum <= 16 Then
             ' For 9 to 16 runners the first 16 - intHnum horses have gates to themselves and the
             ' rest share gates in pairs. Example with 12: horses 1 to 4 get gates 1 to 4, horses 5
             ' and 6 share gate 5, and horses 11 and 12 share gate 8.
-            If k <= 16 - intHnum Then Kaisou = k
-            If k >= 16 - intHnum + 1 Then Kaisou = Int((k - (16 - intHnum) - 1) / 2) + (16 - intHnum) + 1
+            If k <= 16 - intHnum Then Wakuban = k
+            If k >= 16 - intHnum + 1 Then Wakuban = Int((k - (16 - intHnum) - 1) / 2) + (16 - intHnum) + 1
         Else
             ' Above 16 runners the first 24 - intHnum gates hold pairs and the rest hold three
             ' horses each. Example with 18: horses 1 to 12 fill gates 1 to 6 in pairs, 13 to 15
             ' take gate 7 and 16 to 18 take gate 8.
-            If k <= (24 - intHnum) * 2 Then Kaisou = Int((k - 1) / 2) + 1
-            If k >= (24 - intHnum) * 2 + 1 Then Kaisou = Int((k - (24 - intHnum) * 2 - 1) / 3) + (24 - intHnum) + 1
+            If k <= (24 - intHnum) * 2 Then Wakuban = Int((k - 1) / 2) + 1
+            If k >= (24 - intHnum) * 2 + 1 Then Wakuban = Int((k - (24 - intHnum) * 2 - 1) / 3) + (24 - intHnum) + 1
         End If
-        UmabanToWakuban = Kaisou
+        UmabanToWakuban = Wakuban
     End Function
 End Module

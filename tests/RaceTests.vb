@@ -140,7 +140,7 @@ Public Class RaceTests
                    Assert.InRange(win.Sum(), 0.99, 1.01)
                    Assert.All(win.Where(Function(p, i) i <> 3), Sub(p) Assert.True(p > 0))
                    ' The trifecta 5-6-7 keeps its own odds: column and row of horses 6 and 7, with axis 5 left out.
-                   main.SanrenpukuJikuuma.SelectedTab = main.三連単
+                   main.tabBetTypes.SelectedTab = main.三連単
                    main.JikuumaSanrentan.SelectedIndex = 4
                    main.BtnJikuumaSanrentan.PerformClick()
                    Assert.StartsWith(" 7 ■3255.0 ★", CStr(main.DataGridViewSanrentan(4, 5).Value))
@@ -165,7 +165,7 @@ Public Class RaceTests
         day.AddRace("05", 11, "1540", 1600, Twelve, {3, 1, 5})
         Ui.Run(Sub(u)
                    Dim main = Open(0)
-                   main.SanrenpukuJikuuma.SelectedTab = main.三連複
+                   main.tabBetTypes.SelectedTab = main.三連複
                    main.BtnJikuumaSanrenpuku.PerformClick()
                    Assert.Equal(10, main.DataGridViewSanrenpuku.Columns.Count)
                    Assert.Equal(Color.LightPink, main.DataGridViewSanrenpuku(1, 1).Style.BackColor)
@@ -174,7 +174,7 @@ Public Class RaceTests
                    Assert.Equal(9, main.DataGridViewSanrenpuku.Columns.Count)
                    Assert.StartsWith("3 ", main.DataGridViewSanrenpuku.Columns(0).HeaderText)
                    Assert.StartsWith(" 4 ■45.2 ★", CStr(main.DataGridViewSanrenpuku(0, 0).Value))
-                   main.SanrenpukuJikuuma.SelectedTab = main.三連単
+                   main.tabBetTypes.SelectedTab = main.三連単
                    main.JikuumaSanrentan.SelectedIndex = 2
                    main.BtnJikuumaSanrentan.PerformClick()
                    Assert.Equal(11, main.DataGridViewSanrentan.Columns.Count)
