@@ -1,6 +1,6 @@
 Imports System.Reflection
 
-''' <summary>Job 6: automatic betting in RunMode 3.</summary>
+''' <summary>Automatic betting in RunMode 3.</summary>
 Public Class AutobetTests
     Private Const Kaime As String = "C:/Program Files/Simplepat2/kaime"
 

@@ -1,6 +1,6 @@
 Imports System.Drawing.Printing
 
-''' <summary>Jobs 4, 7, 8, 9 and 10: printing, the JV-Link settings, the exit dialog, the about box and the web pages.</summary>
+''' <summary>Printing, the JV-Link settings, the exit dialog, the about box and the web pages.</summary>
 Public Class MenuTests
     <Fact>
     Public Sub PrintDrawsTheSheetOfTheViewedRace()

@@ -1,4 +1,4 @@
-''' <summary>Jobs 1 to 3: the race list, the race view and the trio and trifecta grids.</summary>
+''' <summary>The race list, the race view and the trio and trifecta grids.</summary>
 Public Class RaceTests
     Friend Shared ReadOnly Twelve As Double() = {3.5, 4.2, 6.8, 9.5, 12.0, 15.5, 21.0, 28.0, 35.0, 42.0, 55.0, 70.0}
     Friend Shared ReadOnly Six As Double() = {2.1, 3.8, 5.5, 8.0, 14.0, 25.0}

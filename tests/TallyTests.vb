@@ -1,4 +1,4 @@
-''' <summary>Job 5: the tally over all listed races.</summary>
+''' <summary>The tally over all listed races.</summary>
 Public Class TallyTests
     ''' <summary>Two races; returns where the CSV goes.</summary>
     Private Shared Function Races() As String
