@@ -170,7 +170,7 @@ Partial Public Class frmMain
                                         Bameiinfo.SetData(strBuff)
 
                                         ' The first 12 characters of each entry must equal the
-                                        ' strmykeyID that btnGetRace_Click builds, and the horse
+                                        ' strRacekey that btnGetRace_Click builds, and the horse
                                         ' name starts at character 13.
                                         strBameibuff(bameicount) = Val(Mid(strBuff, 12, 10)) & Mid(strBuff, 26, 2) & Bameiinfo.Bamei
 
